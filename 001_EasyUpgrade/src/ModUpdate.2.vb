@@ -1,0 +1,36 @@
+Module ModUpdate
+
+    <STAThread()> _
+    Public Sub main()
+        Dim dlgM As New frmUpdate
+        dlgM.ShowDialog()
+    End Sub
+
+    Public Function Encrypt(ByVal StrInput As String, ByVal rgbKey As String, ByVal rgbIV As String) As String
+        Dim bt() As Byte = System.Text.Encoding.Default.GetBytes(StrInput)
+
+        Dim objMemory As New System.IO.MemoryStream
+        Dim objDesCrypto As New System.Security.Cryptography.DESCryptoServiceProvider
+        Dim objCryptoStream As New System.Security.Cryptography.CryptoStream(objMemory, objDesCrypto.CreateEncryptor(System.Text.Encoding.Default.GetBytes(rgbKey), System.Text.Encoding.Default.GetBytes(rgbIV)), System.Security.Cryptography.CryptoStreamMode.Write)
+        objCryptoStream.Write(bt, 0, bt.Length)
+        objCryptoStream.FlushFinalBlock()
+        Return Convert.ToBase64String(objMemory.ToArray())
+    End Function
+
+    '''<summary>
+    '''解密函数
+    ''' </summary>
+    ''' <param name="StrInput">需要处理的字符串</param>
+    ''' <param name="rgbKey">密钥</param>
+    ''' <param name="rgbIV">向量</param>
+    ''' <returns>解密后的字符串</returns>
+    Public Function Decrypt(ByVal StrInput As String, ByVal rgbKey As String, ByVal rgbIV As String) As String
+        Dim bt() As Byte = Convert.FromBase64String(StrInput)
+        Dim objMemory As New System.IO.MemoryStream
+        Dim objDesCrypto As New System.Security.Cryptography.DESCryptoServiceProvider
+        Dim objCryptoStream As New System.Security.Cryptography.CryptoStream(objMemory, objDesCrypto.CreateDecryptor(System.Text.Encoding.Default.GetBytes(rgbKey), System.Text.Encoding.Default.GetBytes(rgbIV)), System.Security.Cryptography.CryptoStreamMode.Write)
+        objCryptoStream.Write(bt, 0, bt.Length)
+        objCryptoStream.FlushFinalBlock()
+        Return System.Text.Encoding.Default.GetString(objMemory.ToArray())
+    End Function
+End Module

@@ -1,0 +1,513 @@
+Imports System.IO
+Imports System.Text
+Imports System.Security.Cryptography
+
+Module ModMain
+
+    Public Structure FtpFile
+        Public FileName As String
+        Public Path As String
+        Public LastWriteTime As Date
+    End Structure
+
+    Private ServerUpdateFiles() As FtpFile
+
+    <STAThread()>
+    Public Sub Main(ByVal arg() As String)
+        Dim strCurrentVersion As String
+        Const strServerIni As String = "Version.ini"
+        Const strClientIni As String = "Start.ini"
+        Dim strIniName As String
+        Dim cmdIni As FileInfo
+        Dim strClientMode As String
+        Dim strLoginFtpServer As String
+        Dim strLoginFtpDir As String
+        Dim strLoginFtpUser As String
+        Dim strLoginFtpPWD As String
+        Dim bolLoginFtpFailureStart As Boolean
+        Dim strLoginFtpStartName As String
+
+        Dim strServerVersion As String
+        Dim strServerUpdateFailureStart As Boolean
+
+        Dim strUpdateFilePath As String
+        Dim strLine As String
+        Dim iPos As Integer
+        Dim ex As Exception
+        Dim fs As FtpSupport.FtpStream
+        Dim rc As Integer
+        Dim strServerIniContent As String
+        Dim arrLine As String()
+        Dim j As Integer
+        Dim pos As Integer
+        Dim frmSplash As frmSplash
+        Dim ex1 As Exception
+        Dim ftp As FtpSupport.FtpConnection
+        Dim frmLogin As frmFTPLogin
+        Dim swFtpStart As StreamWriter
+        Dim ex2 As Exception
+        Dim ex3 As Exception
+        Dim ex4 As Exception
+        Dim strServerAppName As String
+        Dim ex5 As Exception
+        Dim frmProgress As frmProgress
+        Dim frmUpdate As frmUpdate
+        Dim swServerVersion As StreamWriter
+        Dim swFtpUpdate As StreamWriter
+        Dim i As Integer
+        Dim dirCurrent As DirectoryInfo
+        Dim ex6 As Exception
+        Dim ex7 As Exception
+        Dim ex8 As Exception
+        Dim dirTemp As DirectoryInfo
+        Dim intfilecount As Integer
+        Dim finfArray() As FileInfo
+        Dim dirShiInfo As DirectoryInfo
+        Dim ex9 As Exception
+        Dim ex10 As Exception
+
+
+        strClientMode = "remote"
+
+        If arg.Length = 1 AndAlso arg(0) = "Delete" Then
+            strIniName = Application.StartupPath & "\" & strServerIni
+            cmdIni = New FileInfo(strIniName)
+
+            If cmdIni.Exists Then
+                cmdIni.Delete()
+            End If
+
+            cmdIni = Nothing
+        Else
+            strIniName = Application.StartupPath & "\" & strClientIni
+            cmdIni = New FileInfo(strIniName)
+
+            If cmdIni.Exists Then
+                Try
+                    cmdIni.Attributes = FileAttributes.Normal
+                    Dim srlocalIni As New StreamReader(strIniName, System.Text.Encoding.Default)
+                    strLine = srlocalIni.ReadLine
+                    While Not strLine Is Nothing
+                        iPos = InStr(strLine, "=")
+                        Select Case LCase(Left(strLine, iPos - 1))
+                            Case "updatemode"
+                                strClientMode = LCase(Trim(Mid(strLine, iPos + 1)))
+                            Case "ftpserver", "server"
+                                strLoginFtpServer = Mid(strLine, iPos + 1)
+                            Case "ftpdir"
+                                strLoginFtpDir = Mid(strLine, iPos + 1)
+                            Case "ftploginuser"
+                                strLoginFtpUser = Mid(strLine, iPos + 1)
+                            Case "ftploginpwd"
+                                Try
+                                    strLoginFtpPWD = Decrypt(Mid(strLine, iPos + 1), "KEY_HERE", "IV__HERE")
+                                Catch ex
+                                End Try
+                            Case "ftpfailurestart"
+                                bolLoginFtpFailureStart = IIf(Mid(strLine, iPos + 1) = "1", True, False)
+                            Case "startfilename"
+                                strLoginFtpStartName = Mid(strLine, iPos + 1)
+                        End Select
+                        strLine = srlocalIni.ReadLine
+                    End While
+
+                    srlocalIni.Close()
+                    srlocalIni = Nothing
+                Catch ex1
+                    MsgBox("配置文件Start.ini无效！", MsgBoxStyle.Exclamation, "提示")
+                    Exit Sub
+                End Try
+            Else
+                MsgBox("缺少配置文件Start.ini！", MsgBoxStyle.Exclamation, "提示")
+                Exit Sub
+            End If
+            cmdIni = Nothing
+
+            strUpdateFilePath = Application.StartupPath()
+
+            If arg.Length > 2 AndAlso arg(0) = "Server" Then
+                strUpdateFilePath = Application.StartupPath() & "\UpdateTemp"
+                If Not Directory.Exists(strUpdateFilePath) Then
+                    Directory.CreateDirectory(strUpdateFilePath)
+                End If
+
+                strLoginFtpServer = arg(1)
+                strLoginFtpUser = arg(2)
+                strLoginFtpPWD = arg(3)
+                strLoginFtpDir = arg(4)
+
+            End If
+
+            strIniName = strUpdateFilePath & "\" & strServerIni
+            cmdIni = New FileInfo(strIniName)
+            If cmdIni.Exists Then
+                cmdIni.Attributes = FileAttributes.Normal
+                Dim srServerIni As New StreamReader(strIniName, System.Text.Encoding.Default)
+                strCurrentVersion = srServerIni.ReadLine
+                srServerIni.Close()
+                srServerIni = Nothing
+            End If
+            cmdIni = Nothing
+
+            If strClientMode = "remote" Or (arg.Length > 0 AndAlso arg(0) = "Server") Then
+                Try
+                    If arg.Length > 0 AndAlso arg(0) = "Server" Then
+                        frmSplash = New frmSplash
+                        frmSplash.Show()
+                        frmSplash.Refresh()
+
+                        ftp = New FtpSupport.FtpConnection(strLoginFtpServer, strLoginFtpUser, strLoginFtpPWD)
+                        frmSplash.Dispose()
+                        frmSplash = Nothing
+                    Else
+                        ftp = New FtpSupport.FtpConnection(strLoginFtpServer, strLoginFtpUser, strLoginFtpPWD)
+                    End If
+                Catch ex1
+                    If arg.Length > 0 AndAlso arg(0) = "Server" Then
+                        MsgBox("无法连接远程升级服务器，请正确配置远程升级服务器或者从开发商网站下载最新补丁，谢谢！", MsgBoxStyle.Information, "提示")
+                        Exit Sub
+                    End If
+
+                    MsgBox("指定的服务器资源不存在或无法访问，这将导致无法检测最新的应用程序版本，请检查服务器设置或网络！", MsgBoxStyle.Information, "提示")
+                    frmLogin = New frmFTPLogin
+                    frmLogin.txtFtpServer.Text = strLoginFtpServer
+                    frmLogin.txtUser.Text = strLoginFtpUser
+                    frmLogin.txtPWD.Text = strLoginFtpPWD
+                    If frmLogin.ShowDialog = Windows.Forms.DialogResult.OK Then
+                        strLoginFtpServer = frmLogin.txtFtpServer.Text
+                        strLoginFtpUser = frmLogin.txtUser.Text
+                        strLoginFtpPWD = frmLogin.txtPWD.Text
+
+                        Try
+                            ftp = New FtpSupport.FtpConnection(strLoginFtpServer, strLoginFtpUser, strLoginFtpPWD)
+                            swFtpStart = New StreamWriter(strUpdateFilePath & "\" & strClientIni, False, System.Text.Encoding.Default)
+                            swFtpStart.WriteLine("FtpServer=" & strLoginFtpServer)
+                            swFtpStart.WriteLine("FtpDir=" & strLoginFtpDir)
+                            swFtpStart.WriteLine("FtpLoginUser=" & strLoginFtpUser)
+                            swFtpStart.WriteLine("FtpLoginPwd=" & Encrypt(strLoginFtpPWD, "KEY_HERE", "IV__HERE"))
+                            swFtpStart.WriteLine("FtpFailureStart=" & IIf(bolLoginFtpFailureStart, "1", "0"))
+                            swFtpStart.WriteLine("StartFileName=" & strLoginFtpStartName)
+                            swFtpStart.Close()
+                            swFtpStart = Nothing
+                        Catch ex2
+                            MsgBox("指定的服务器资源不存在或无法访问，这将导致无法检测最新的应用程序版本，请检查服务器设置或网络！", MsgBoxStyle.Information, "提示")
+                            If bolLoginFtpFailureStart Then
+                                Try
+                                    Shell(strLoginFtpStartName, AppWinStyle.NormalFocus)
+                                Catch ex3
+                                    MsgBox("未找到文件：" & strLoginFtpStartName & "。", MsgBoxStyle.Exclamation, "提示")
+                                End Try
+                            End If
+                            Exit Sub
+                        End Try
+                    Else
+                        If bolLoginFtpFailureStart Then
+                            Try
+                                Shell(strLoginFtpStartName, AppWinStyle.NormalFocus)
+                            Catch ex4
+                                MsgBox("未找到文件：" & strLoginFtpStartName & "。", MsgBoxStyle.Exclamation, "提示")
+                            End Try
+                        End If
+                        Exit Sub
+                    End If
+                End Try
+
+                If strLoginFtpDir <> "" Then
+                    Try
+                        ftp.SetCurrentDirectory(strLoginFtpDir)
+                    Catch ex5
+                        If arg.Length > 0 AndAlso arg(0) = "Server" Then
+                            Exit Sub
+                        Else
+                            MsgBox("无效的Ftp文件夹！", MsgBoxStyle.Exclamation, "提示")
+                            If bolLoginFtpFailureStart Then
+                                Try
+                                    Shell(strLoginFtpStartName, AppWinStyle.NormalFocus)
+                                Catch ex6
+                                    MsgBox("未找到文件：" & strLoginFtpStartName & "。", MsgBoxStyle.Exclamation, "提示")
+                                End Try
+                            End If
+                            Exit Sub
+                        End If
+                    End Try
+                End If
+
+                If ftp.FileExist("Update.ini") Then
+                    Try
+                        fs = ftp.OpenFile("Update.ini", FtpSupport.GenericRights.Read, FtpSupport.FtpTransferType.Ascii)
+                        rc = fs.ReadByte
+                        While rc <> -1
+                            strServerIniContent += Chr(rc)
+                            rc = fs.ReadByte
+                        End While
+                        fs.Close()
+                        fs = Nothing
+
+                        arrLine = Split(strServerIniContent, vbLf)
+                        For j = 0 To arrLine.Length - 1
+                            pos = InStr(arrLine(j), "=")
+                            If pos > 0 Then
+                                Select Case LCase(Left(arrLine(j), pos - 1))
+                                    Case "version"
+                                        Do Until Right(arrLine(j), 1) <> vbCr
+                                            arrLine(j) = Left(arrLine(j), Len(arrLine(j)) - 1)
+                                        Loop
+                                        strServerVersion = Mid(arrLine(j), pos + 1)
+
+                                    Case "updatefailurestart"
+                                        Do Until Right(arrLine(j), 1) <> vbCr
+                                            arrLine(j) = Left(arrLine(j), Len(arrLine(j)) - 1)
+                                        Loop
+                                        strServerUpdateFailureStart = IIf(Mid(arrLine(j), pos + 1) = "1", True, False)
+
+                                End Select
+                            End If
+
+                        Next
+
+                    Catch ex7
+                        MsgBox("读取服务器配置文件时出错，信息：" & ex7.Message, MsgBoxStyle.Exclamation, "升级失败")
+                        Exit Sub
+                    End Try
+
+                    If strCurrentVersion < strServerVersion Then
+                        frmUpdate = New frmUpdate
+                        If arg.Length > 0 AndAlso arg(0) = "Server" Then
+                            frmUpdate.Label1.Text = "    检测到了最新的应用程序版本，点击【确定】下载最新的版本。"
+                        End If
+                        frmUpdate.lblServerVersion.Text = "最新版本：" & strServerVersion
+                        frmUpdate.lblClientVersion.Text = "本地版本：" & strCurrentVersion
+                        If frmUpdate.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+                            Exit Sub
+                        End If
+                        frmUpdate.Dispose()
+                        frmUpdate = Nothing
+
+                        frmProgress = New frmProgress
+                        frmProgress.Show()
+                        frmProgress.Refresh()
+                        Try
+                            GetServerUpdateFiles(ftp, strLoginFtpDir, "/")
+                            If Not ServerUpdateFiles Is Nothing Then
+                                frmProgress.ProgressBar1.Maximum = ServerUpdateFiles.Length
+
+                                For i = 0 To ServerUpdateFiles.Length - 1
+                                    If ServerUpdateFiles(i).Path <> "/" Then
+                                        dirCurrent = New DirectoryInfo(strUpdateFilePath & ServerUpdateFiles(i).Path)
+                                        If Not dirCurrent.Exists Then
+                                            dirCurrent.Create()
+                                        End If
+                                        dirCurrent = Nothing
+                                    End If
+
+                                    strIniName = strUpdateFilePath & IIf(ServerUpdateFiles(i).Path = "/", "", ServerUpdateFiles(i).Path) & "\" & ServerUpdateFiles(i).FileName
+
+                                    cmdIni = New FileInfo(strIniName)
+
+                                    If Not cmdIni.Exists OrElse Format(cmdIni.LastWriteTime, "yyyy-MM-dd HH:mm") <> Format(ServerUpdateFiles(i).LastWriteTime, "yyyy-MM-dd HH:mm") Then
+                                        frmProgress.lblCopyMsg.Text = "正在下载" & IIf(ServerUpdateFiles(i).Path = "/", "", ServerUpdateFiles(i).Path & "/") & ServerUpdateFiles(i).FileName & "..."
+                                        frmProgress.Refresh()
+                                        ftp.GetFile("/" & strLoginFtpDir & ServerUpdateFiles(i).Path & "/" & ServerUpdateFiles(i).FileName, strIniName, False, FileAttributes.Normal, FtpSupport.FtpTransferType.Binary)
+                                        cmdIni.LastWriteTime = ServerUpdateFiles(i).LastWriteTime
+                                    End If
+
+                                    cmdIni = Nothing
+
+                                    frmProgress.ProgressBar1.Value = frmProgress.ProgressBar1.Value + 1
+
+                                Next
+                                frmProgress.Dispose()
+                            End If
+
+                            swServerVersion = New StreamWriter(strUpdateFilePath & "\" & strServerIni, False, System.Text.Encoding.Default)
+                            swServerVersion.WriteLine(strServerVersion)
+                            swServerVersion.Close()
+                            swServerVersion = Nothing
+
+                            If arg.Length > 0 AndAlso arg(0) = "Server" Then
+                                swFtpUpdate = New StreamWriter(strUpdateFilePath & "\" & "Update.ini", False, System.Text.Encoding.Default)
+                                swFtpUpdate.WriteLine("Version=" & strServerVersion)
+                                swFtpUpdate.Close()
+                                swFtpUpdate = Nothing
+                                MsgBox("下载升级包成功，请重新启动应用程序以使用最新更新！", MsgBoxStyle.Information, "提示")
+                                Exit Sub
+                            Else
+                                MsgBox("升级成功，欢迎您使用最新的应用程序，点击【确定】后将启动最新的应用程序！", MsgBoxStyle.Information, "升级成功")
+                            End If
+
+                        Catch ex8
+                            frmProgress.Dispose()
+                            MsgBox("应用程序升级失败！请查看您是否正在使用本应用程序，若是，则请将其关闭后重试！错误信息：" & ex8.Message, MsgBoxStyle.Exclamation, "升级失败")
+                            If strServerUpdateFailureStart Then
+                                If arg.Length > 0 AndAlso arg(0) = "Server" Then Exit Sub
+                            Else
+                                Exit Sub
+                            End If
+                        End Try
+                    Else
+                        If arg.Length > 0 AndAlso arg(0) = "Server" Then
+                            MsgBox("当前应用程序已经是最新版本！", MsgBoxStyle.Information, "提示")
+                            Exit Sub
+                        End If
+                    End If
+                Else
+                    If arg.Length > 0 AndAlso arg(0) = "Server" Then Exit Sub
+
+                    MsgBox("服务器缺少配置文件，这将导致无法检测最新的应用程序版本，请检查服务器设置！", MsgBoxStyle.Information, "提示")
+                    If Not bolLoginFtpFailureStart Then
+                        Exit Sub
+                    End If
+                End If
+            Else
+                strIniName = Application.StartupPath() & "\UpdateTemp\Update.ini"
+                cmdIni = New FileInfo(strIniName)
+                If cmdIni.Exists Then
+                    cmdIni.Attributes = FileAttributes.Normal
+                    Dim srvserverIni As New StreamReader(strIniName, System.Text.Encoding.Default)
+                    strServerAppName = srvserverIni.ReadLine
+                    iPos = InStr(strServerAppName, "=")
+                    If iPos > 0 Then
+                        Select Case LCase(Left(strServerAppName, iPos - 1))
+                            Case "version"
+                                strServerVersion = Mid(strServerAppName, iPos + 1)
+                        End Select
+                    End If
+                    srvserverIni.Close()
+                    srvserverIni = Nothing
+                Else
+                    strServerVersion = strCurrentVersion
+                End If
+
+                cmdIni = Nothing
+
+                If strCurrentVersion < strServerVersion Then
+                    frmProgress = New frmProgress
+                    frmProgress.lblCopyMsg.Text = "正在更新..."
+                    frmProgress.Show()
+                    frmProgress.Refresh()
+                    Try
+                        dirTemp = New DirectoryInfo(Application.StartupPath() & "\UpdateTemp")
+
+                        finfArray = dirTemp.GetFiles("*.*", IO.SearchOption.AllDirectories)
+
+                        frmProgress.ProgressBar1.Maximum = finfArray.Length
+
+                        For intfilecount = 0 To finfArray.Length - 1
+                            If LCase(finfArray(intfilecount).Name) <> "start.exe" And LCase(finfArray(intfilecount).Name) <> "ftpsupport.dll" And LCase(finfArray(intfilecount).Name) <> "version.ini" And LCase(finfArray(intfilecount).Name) <> "update.ini" And LCase(finfArray(intfilecount).Name) <> "start.ini" And LCase(finfArray(intfilecount).Name) <> "loginfo.ini" And LCase(finfArray(intfilecount).Name) <> "user.ini" And LCase(finfArray(intfilecount).Name) <> "easyconfig.inf" Then
+                                If Not Directory.Exists(Application.StartupPath() & Mid(finfArray(intfilecount).DirectoryName, Len(Application.StartupPath() & "UpdateTemp\") + 1)) Then
+                                    Directory.CreateDirectory(Application.StartupPath() & Mid(finfArray(intfilecount).DirectoryName, Len(Application.StartupPath() & "UpdateTemp\") + 1))
+                                End If
+                                If Right(finfArray(intfilecount).DirectoryName, 1) = "\" Then
+                                    dirShiInfo = New DirectoryInfo(Application.StartupPath() & Mid(finfArray(intfilecount).FullName, Len(Application.StartupPath() & "UpdateTemp\") + 1))
+                                    If Not dirShiInfo.Exists Then
+                                        dirShiInfo.Create()
+                                    End If
+                                    dirShiInfo = Nothing
+                                End If
+                                strIniName = Application.StartupPath() & Mid(finfArray(intfilecount).FullName, Len(Application.StartupPath() & "UpdateTemp\") + 1)
+
+                                cmdIni = New FileInfo(strIniName)
+
+                                If Not cmdIni.Exists OrElse cmdIni.LastWriteTime <> finfArray(intfilecount).LastWriteTime Then
+                                    frmProgress.lblCopyMsg.Text = "正在更新" & strIniName & "..."
+                                    frmProgress.Refresh()
+                                    finfArray(intfilecount).CopyTo(strIniName, True)
+                                    cmdIni.LastWriteTime = finfArray(intfilecount).LastWriteTime
+                                End If
+
+                                cmdIni = Nothing
+                            End If
+
+                            frmProgress.ProgressBar1.Value = frmProgress.ProgressBar1.Value + 1
+
+                        Next
+
+                    Catch ex9
+                        frmProgress.Dispose()
+                        MsgBox("应用程序升级失败！请查看您是否正在使用本应用程序，若是，则请将其关闭后重试！错误信息：" & ex9.Message, MsgBoxStyle.Exclamation, "升级失败")
+                        If Not strServerUpdateFailureStart Then Exit Sub
+                    End Try
+                    Dim swClientVersion As New StreamWriter(Application.StartupPath() & "\" & strServerIni, False, System.Text.Encoding.Default)
+                    swClientVersion.WriteLine(strServerVersion)
+                    swClientVersion.Close()
+                    swClientVersion = Nothing
+                    frmProgress.Dispose()
+                End If
+            End If
+
+            Try
+                Shell(strLoginFtpStartName, AppWinStyle.NormalFocus)
+            Catch ex10
+                MsgBox("未找到文件：" & strLoginFtpStartName & "。", MsgBoxStyle.Exclamation, "提示")
+            End Try
+        End If
+    End Sub
+
+    Private Sub GetServerUpdateFiles(ByVal ftp As FtpSupport.FtpConnection, ByVal FtpDir As String, ByVal Path As String)
+        Dim finfo As FtpSupport.Win32FindData
+        Dim ex As Exception
+        Dim i As Integer
+
+        Try
+            ftp.SetCurrentDirectory("/" & FtpDir & Path)
+            For Each finfo In ftp.FindFiles()
+                If Left(finfo.FileName, 1) <> "." Then
+                    If finfo.FileAttributes = FileAttributes.Directory Then
+                        GetServerUpdateFiles(ftp, FtpDir, IIf(Path = "/", "", Path) & "/" & finfo.FileName)
+                        ftp.SetCurrentDirectory("/" & FtpDir & Path)
+                    ElseIf LCase(finfo.FileName) <> "start.exe" And LCase(finfo.FileName) <> "ftpsupport.dll" And LCase(finfo.FileName) <> "version.ini" And LCase(finfo.FileName) <> "update.ini" And LCase(finfo.FileName) <> "start.ini" And LCase(finfo.FileName) <> "loginfo.ini" And LCase(finfo.FileName) <> "user.ini" And LCase(finfo.FileName) <> "easyconfig.inf" Then
+                        If ServerUpdateFiles Is Nothing Then
+                            ReDim Preserve ServerUpdateFiles(0)
+                        Else
+                            ReDim Preserve ServerUpdateFiles(ServerUpdateFiles.Length)
+                        End If
+                        i = ServerUpdateFiles.Length - 1
+                        ServerUpdateFiles(i).FileName = finfo.FileName
+                        ServerUpdateFiles(i).Path = Path
+                        ServerUpdateFiles(i).LastWriteTime = finfo.LastWriteTime.AddHours(-8)
+                    End If
+                End If
+            Next
+        Catch ex
+        End Try
+    End Sub
+
+    Public Function Encrypt(ByVal StrInput As String, ByVal rgbKey As String, ByVal rgbIV As String) _
+    As String
+        Dim byKey() As Byte = Nothing
+        Dim IV() As Byte = Nothing
+        Dim byInput() As Byte
+        Dim ms As New IO.MemoryStream
+        Dim cst As CryptoStream
+        Dim des As New Security.Cryptography.DESCryptoServiceProvider
+
+        byKey = System.Text.Encoding.Default.GetBytes(rgbKey)
+        IV = System.Text.Encoding.Default.GetBytes(rgbIV)
+        byInput = System.Text.Encoding.Default.GetBytes(StrInput)
+        cst = New CryptoStream(ms, des.CreateEncryptor(byKey, IV), CryptoStreamMode.Write)
+        cst.Write(byInput, 0, byInput.Length)
+        cst.FlushFinalBlock()
+
+        Encrypt = Convert.ToBase64String(ms.ToArray)
+    End Function
+
+    Public Function Decrypt(ByVal StrInput As String, ByVal rgbKey As String, ByVal rgbIV As String) As String
+        Dim byKey() As Byte = Nothing
+        Dim IV() As Byte = Nothing
+        Dim byInput() As Byte
+        Dim ms As New IO.MemoryStream
+        Dim cst As CryptoStream
+        Dim des As New Security.Cryptography.DESCryptoServiceProvider
+
+        byKey = System.Text.Encoding.Default.GetBytes(rgbKey)
+        IV = System.Text.Encoding.Default.GetBytes(rgbIV)
+        byInput = Convert.FromBase64String(StrInput)
+        cst = New CryptoStream(ms, des.CreateDecryptor(byKey, IV), CryptoStreamMode.Write)
+        cst.Write(byInput, 0, byInput.Length)
+        cst.FlushFinalBlock()
+        Dim tt() As Byte
+        tt = ms.ToArray()
+        Decrypt = System.Text.Encoding.Default.GetString(tt)
+    End Function
+
+End Module
