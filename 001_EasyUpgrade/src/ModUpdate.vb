@@ -1,5 +1,11 @@
 Imports System.Runtime.InteropServices
 Module ModUpdate
+    <STAThread()> _
+    Public Sub main()
+        Dim dlgM As New frmUpdate
+        dlgM.ShowDialog()
+    End Sub
+
     <DllImport("kernel32")> _
    Private Function WritePrivateProfileString(ByVal lpApplicationName As String, _
        ByVal lpKeyName As String, ByVal lpString As String, _
@@ -26,41 +32,31 @@ Module ModUpdate
         Return WritePrivateProfileString(appName, keyName, keyValue, IniFileName)
     End Function
 
-    Public Function Encrypt( _
-      ByVal text As String, _
-      ByVal key As String, _
-      ByVal init As String _
-    ) As String
-        Dim cd As System.Text.ASCIIEncoding = New System.Text.ASCIIEncoding
-        Dim iv() As Byte = cd.GetBytes(init)
+    Public Function Encrypt(ByVal StrInput As String, ByVal rgbKey As String, ByVal rgbIV As String) As String
+        Dim bt() As Byte = System.Text.Encoding.Default.GetBytes(StrInput)
 
-        Dim des As System.Security.Cryptography.DESCryptoServiceProvider = _
-      New System.Security.Cryptography.DESCryptoServiceProvider
-
-        Dim enc_data() As Byte = _
-          des.CreateEncryptor(cd.GetBytes(key), iv).TransformFinalBlock( _
-            cd.GetBytes(text), 0, text.Length)
-
-        Return Convert.ToBase64String(enc_data)
+        Dim objMemory As New System.IO.MemoryStream
+        Dim objDesCrypto As New System.Security.Cryptography.DESCryptoServiceProvider
+        Dim objCryptoStream As New System.Security.Cryptography.CryptoStream(objMemory, objDesCrypto.CreateEncryptor(System.Text.Encoding.Default.GetBytes(rgbKey), System.Text.Encoding.Default.GetBytes(rgbIV)), System.Security.Cryptography.CryptoStreamMode.Write)
+        objCryptoStream.Write(bt, 0, bt.Length)
+        objCryptoStream.FlushFinalBlock()
+        Return Convert.ToBase64String(objMemory.ToArray())
     End Function
 
-    Public Function Decrypt( _
-      ByVal enc_text As String, _
-      ByVal key As String, _
-      ByVal init As String _
-    ) As String
-        Dim cd As System.Text.ASCIIEncoding = New System.Text.ASCIIEncoding
-        Dim iv() As Byte = cd.GetBytes(init)
-
-        Dim enc_data() As Byte = Convert.FromBase64String(enc_text)
-
-        Dim des As System.Security.Cryptography.DESCryptoServiceProvider = _
-      New System.Security.Cryptography.DESCryptoServiceProvider
-
-        Dim data() As Byte = _
-          des.CreateDecryptor(cd.GetBytes(key), iv).TransformFinalBlock( _
-            enc_data, 0, enc_data.Length)
-
-        Return cd.GetString(data)
+    '''<summary>
+    '''解密函数
+    ''' </summary>
+    ''' <param name="StrInput">需要处理的字符串</param>
+    ''' <param name="rgbKey">密钥</param>
+    ''' <param name="rgbIV">向量</param>
+    ''' <returns>解密后的字符串</returns>
+    Public Function Decrypt(ByVal StrInput As String, ByVal rgbKey As String, ByVal rgbIV As String) As String
+        Dim bt() As Byte = Convert.FromBase64String(StrInput)
+        Dim objMemory As New System.IO.MemoryStream
+        Dim objDesCrypto As New System.Security.Cryptography.DESCryptoServiceProvider
+        Dim objCryptoStream As New System.Security.Cryptography.CryptoStream(objMemory, objDesCrypto.CreateDecryptor(System.Text.Encoding.Default.GetBytes(rgbKey), System.Text.Encoding.Default.GetBytes(rgbIV)), System.Security.Cryptography.CryptoStreamMode.Write)
+        objCryptoStream.Write(bt, 0, bt.Length)
+        objCryptoStream.FlushFinalBlock()
+        Return System.Text.Encoding.Default.GetString(objMemory.ToArray())
     End Function
 End Module

@@ -33,7 +33,7 @@ Public Class frmUpdate
             rd.Close()
             rd = Nothing
             If File.Exists(Application.StartupPath & "\Start.exe") Then
-                System.Diagnostics.Process.Start(Application.StartupPath & "\Start.exe", "Server " & strServer & " " & strUser & " " & strPwd & " " & strDir)
+                System.Diagnostics.Process.Start(Path.Combine(Application.StartupPath, "Start.exe"), "Server " & strServer & " " & strUser & " " & strPwd & " " & strDir)
             Else
                 MsgBox("缺少应用程序升级组件！", MsgBoxStyle.Exclamation, "提示")
             End If

@@ -35,7 +35,7 @@ Partial Class GanttChart
         Me.C1CommandLink5 = New C1.Win.C1Command.C1CommandLink
         Me.cmdRefresh = New C1.Win.C1Command.C1Command
         Me.C1CommandHolder1 = New C1.Win.C1Command.C1CommandHolder
-        Me.GanttRuler1 = New BriroVo.GanttRuler
+        Me.GanttRuler1 = New Global.BriroVo.GanttRuler
         CType(Me.C1CommandHolder1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -137,7 +137,7 @@ Partial Class GanttChart
         Me.GanttRuler1.Name = "GanttRuler1"
         Me.GanttRuler1.Size = New System.Drawing.Size(384, 43)
         Me.GanttRuler1.TabIndex = 0
-        Me.GanttRuler1.Zoom = BriroVo.ZoomEnum.Hours24
+        Me.GanttRuler1.Zoom = Global.BriroVo.ZoomEnum.Hours24
         '
         'GanttChart
         '

@@ -56,7 +56,7 @@ Partial Class GanttMPS
         Me.cmdSetFinished = New C1.Win.C1Command.C1Command
         Me.C1CommandLink15 = New C1.Win.C1Command.C1CommandLink
         Me.cmdSetUnFinished = New C1.Win.C1Command.C1Command
-        Me.GanttRuler1 = New BriroVo.GanttRuler
+        Me.GanttRuler1 = New Global.BriroVo.GanttRuler
         Me.C1ContextMenu1_Block2 = New C1.Win.C1Command.C1ContextMenu
         Me.C1CommandLink16 = New C1.Win.C1Command.C1CommandLink
         CType(Me.C1CommandHolder1, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -278,7 +278,7 @@ Partial Class GanttMPS
         Me.GanttRuler1.Name = "GanttRuler1"
         Me.GanttRuler1.Size = New System.Drawing.Size(384, 43)
         Me.GanttRuler1.TabIndex = 3
-        Me.GanttRuler1.Zoom = BriroVo.ZoomEnum.Hours24
+        Me.GanttRuler1.Zoom = Global.BriroVo.ZoomEnum.Hours24
         '
         'C1ContextMenu1_Block2
         '
@@ -305,7 +305,7 @@ Partial Class GanttMPS
     End Sub
     Friend WithEvents lblProject As System.Windows.Forms.Label
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
-    Friend WithEvents GanttRuler1 As BriroVo.GanttRuler
+    Friend WithEvents GanttRuler1 As Global.BriroVo.GanttRuler
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents C1ContextMenu1_Ruler As C1.Win.C1Command.C1ContextMenu
     Friend WithEvents C1CommandLink1 As C1.Win.C1Command.C1CommandLink

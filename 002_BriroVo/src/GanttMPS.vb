@@ -225,14 +225,14 @@ Public Class GanttMPS
         UserEvent = Nothing
     End Sub
     Private Sub GanttMPS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        UserEvent = BriroVo.EasyUser.EventHandler
+        UserEvent = ModMPS.EasyUser.EventHandler
         ' Without a skin, the designer colors are kept.
-        If BriroVo.EasyUser.Skin Is Nothing Then Exit Sub
-        Me.C1ContextMenu1_Ruler.BackColor = BriroVo.EasyUser.Skin.CommandBackColor
-        Me.C1ContextMenu1_Block.BackColor = BriroVo.EasyUser.Skin.CommandBackColor
-        Me.C1ContextMenu1_Block2.BackColor = BriroVo.EasyUser.Skin.CommandBackColor
-        Me.C1ContextMenu1_WorkCenter.BackColor = BriroVo.EasyUser.Skin.CommandBackColor
-        Me.C1CommandHolder1.LookAndFeel = BriroVo.EasyUser.Skin.CommandLookAndFeel
+        If ModMPS.EasyUser.Skin Is Nothing Then Exit Sub
+        Me.C1ContextMenu1_Ruler.BackColor = ModMPS.EasyUser.Skin.CommandBackColor
+        Me.C1ContextMenu1_Block.BackColor = ModMPS.EasyUser.Skin.CommandBackColor
+        Me.C1ContextMenu1_Block2.BackColor = ModMPS.EasyUser.Skin.CommandBackColor
+        Me.C1ContextMenu1_WorkCenter.BackColor = ModMPS.EasyUser.Skin.CommandBackColor
+        Me.C1CommandHolder1.LookAndFeel = ModMPS.EasyUser.Skin.CommandLookAndFeel
     End Sub
 
     '工作中心菜单
@@ -356,7 +356,7 @@ Public Class GanttMPS
             ' Trip blocks get no menu.
             If sender.ParentWorkCenterID = 0 Then
                 C1ContextMenu1_Block.ShowContextMenu(sender, e.Location)
-            ElseIf ActiveBlock.BlockType <> BlockTypeEnum.Trip Then
+            ElseIf ActiveBlock.BlockType <> BlockTypeEnum.Break Then
                 C1ContextMenu1_Block2.ShowContextMenu(sender, e.Location)
             End If
         End If
@@ -575,7 +575,7 @@ Public Class GanttMPS
     Private Sub cmdEditBlock_Click(ByVal sender As Object, ByVal e As C1.Win.C1Command.ClickEventArgs) Handles cmdEditBlock.Click
         If sender.Enabled = False Then Exit Sub
         ' Trip blocks are never edited.
-        If ActiveBlock.BlockType = BlockTypeEnum.Trip Then Exit Sub
+        If ActiveBlock.BlockType = BlockTypeEnum.Break Then Exit Sub
         If EditBlock(ActiveBlock.WorkCenterID, ActiveBlock.StartTime) Then
             DrawGanttChart()
         End If

@@ -270,7 +270,7 @@ Public Class GraphMPS
             If sender.ParentWorkCenterID = 0 Then
                 Me.C1ContextMenu_Block.ShowContextMenu(sender, e.Location)
             Else
-                If Me.ActiveBlock.BlockType <> BlockTypeEnum.Lunch Then
+                If Me.ActiveBlock.BlockType <> BlockTypeEnum.Break Then
                     Me.C1ContextMenu1_Block2.ShowContextMenu(sender, e.Location)
                 End If
             End If
@@ -442,7 +442,7 @@ Public Class GraphMPS
         ' there too.
         If Not sender.Enabled Then Return
 
-        If ActiveBlock.BlockType = BlockTypeEnum.Lunch Then Exit Sub
+        If ActiveBlock.BlockType = BlockTypeEnum.Break Then Exit Sub
 
         If EditBlock(ActiveBlock.WorkCenterID, ActiveBlock.StartTime) Then
             LoadGraph()

@@ -23,7 +23,7 @@ Partial Class frmGantt
         Me.cmbSaleOrder = New Easy.Win.EasyBill.BillDataComboBox
         Me.btnClose = New System.Windows.Forms.Button
         Me.btnRefresh = New System.Windows.Forms.Button
-        Me.GanttChart1 = New BriroVo.GanttChart
+        Me.GanttChart1 = New Global.BriroVo.GanttChart
         Me.SuspendLayout()
         '
         'cmbSaleOrder
@@ -75,7 +75,7 @@ Partial Class frmGantt
         Me.GanttChart1.Size = New System.Drawing.Size(824, 486)
         Me.GanttChart1.StartDate = New Date(2009, 10, 13, 0, 0, 0, 0)
         Me.GanttChart1.TabIndex = 3
-        Me.GanttChart1.Zoom = BriroVo.ZoomEnum.Hours12
+        Me.GanttChart1.Zoom = Global.BriroVo.ZoomEnum.Hours12
         '
         'frmGantt
         '
@@ -93,7 +93,7 @@ Partial Class frmGantt
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents GanttChart1 As BriroVo.GanttChart
+    Friend WithEvents GanttChart1 As Global.BriroVo.GanttChart
     Friend WithEvents cmbSaleOrder As Easy.win.EasyBill.BillDataComboBox
     Friend WithEvents btnClose As System.Windows.Forms.Button
     Friend WithEvents btnRefresh As System.Windows.Forms.Button

@@ -1,0 +1,56 @@
+' Stand-in for the vendor framework's report component Easy.Win.EasyReport: the report window and its
+' help / about events. Connection, user and EventHandler are process-wide (Shared), as in EasyUser.
+Namespace Easy.Win.EasyReport
+
+    Public Class EventHandler
+        Public Event OnHelpClick(ByVal sender As Object, ByVal e As CommandClickEventArgs)
+        Public Event OnAboutClick(ByVal sender As Object, ByVal e As CommandClickEventArgs)
+
+        Friend Function RaiseHelpOrAbout(ByVal sender As Object, ByVal about As Boolean) As Boolean
+            Dim e As New CommandClickEventArgs
+            If about Then RaiseEvent OnAboutClick(sender, e) Else RaiseEvent OnHelpClick(sender, e)
+            Return Not e.UnDoDefault
+        End Function
+
+        Public Class CommandClickEventArgs
+            Inherits System.EventArgs
+            Public Property UnDoDefault As Boolean
+        End Class
+    End Class
+
+    Public Class EasyReport
+        Private Shared s_Cnn As EasyDBConnection, s_UserID As Integer
+        Private Shared ReadOnly s_Events As New EventHandler
+
+        ''' <summary>The connection given by the program, else the login's.</summary>
+        Public Property Connection() As EasyDBConnection
+            Get
+                Return If(s_Cnn, EasyUser.EasyUser.Cnn)
+            End Get
+            Set(ByVal value As EasyDBConnection)
+                s_Cnn = value
+            End Set
+        End Property
+        Public Property UserID() As Integer
+            Get
+                Return If(s_UserID <> 0, s_UserID, EasyUser.EasyUser.UserID)
+            End Get
+            Set(ByVal value As Integer)
+                s_UserID = value
+            End Set
+        End Property
+        Public ReadOnly Property EventHandler() As EventHandler
+            Get
+                Return s_Events
+            End Get
+        End Property
+
+        ''' <summary>The framework's report window for a report (opened from the menu).</summary>
+        Friend Sub ShowReport(ByVal reportID As String)
+            Dim fm As New EasyWindow("报表 - " & reportID, AddressOf s_Events.RaiseHelpOrAbout)
+            fm.Grid.AllowEditing = False
+            fm.ShowDialog()
+            fm.Dispose()
+        End Sub
+    End Class
+End Namespace

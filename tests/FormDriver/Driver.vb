@@ -1,0 +1,83 @@
+' Test helper. Usage: mono FormDriver.exe <program.exe> [args...]
+' Copied beside the program, it starts the program's own entry point in this process, so that the
+' program's Application.StartupPath is that folder. Each modal window that the program opens is
+' written to the log (DRIVER_LOG: type, title and the texts of its controls) and answered by the first
+' unused line of the script (DRIVER_SCRIPT) whose first field is the window's type name or title:
+'   <type or title> TAB set <control>=<text> TAB click <button> TAB result OK|Cancel ...
+' A modal window that no line answers is closed with Cancel (a message box with OK).
+Imports System.Reflection
+
+Module Driver
+    Private ReadOnly Script As New List(Of String())
+    Private ReadOnly Seen As New HashSet(Of Form)
+    Private LogFile As String
+
+    <STAThread()>
+    Public Function Main(ByVal args() As String) As Integer
+        LogFile = Environment.GetEnvironmentVariable("DRIVER_LOG")
+        Dim scriptFile As String = Environment.GetEnvironmentVariable("DRIVER_SCRIPT")
+        If scriptFile <> "" AndAlso IO.File.Exists(scriptFile) Then
+            For Each line As String In IO.File.ReadAllLines(scriptFile)
+                If line.Trim() <> "" Then Script.Add(line.Split(ControlChars.Tab))
+            Next
+        End If
+        Dim timer As New Timer With {.Interval = 300}
+        AddHandler timer.Tick, AddressOf Answer
+        timer.Start()
+        Dim program As Assembly = Assembly.LoadFrom(IO.Path.Combine(Application.StartupPath, args(0)))
+        Dim entry As MethodInfo = program.EntryPoint
+        Dim rest() As String = args.Skip(1).ToArray()
+        entry.Invoke(Nothing, If(entry.GetParameters().Length = 0, Nothing, New Object() {rest}))
+        timer.Stop()
+        Log("EXIT")
+        Return 0
+    End Function
+
+    Private Sub Log(ByVal text As String)
+        If LogFile <> "" Then IO.File.AppendAllText(LogFile, text & vbLf)
+    End Sub
+
+    Private Function Texts(ByVal parent As Control) As String
+        Dim result As String = ""
+        For Each c As Control In parent.Controls
+            If c.Text <> "" Then result &= " [" & c.Name & "=" & c.Text & "]"
+            result &= Texts(c)
+        Next
+        Return result
+    End Function
+
+    Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            If Not f.Visible OrElse Seen.Contains(f) Then Continue For
+            Seen.Add(f)
+            Dim kind As String = f.GetType().Name
+            Dim message As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Log("FORM " & kind & " | " & f.Text & " |" & If(message Is Nothing, "", " " & CStr(message.GetValue(f))) & Texts(f))
+            If Not f.Modal Then Continue For
+            Dim rule() As String = Script.FirstOrDefault(Function(r) r(0) = kind OrElse r(0) = f.Text)
+            If rule Is Nothing Then
+                f.DialogResult = If(kind = "MessageBoxForm", DialogResult.OK, DialogResult.Cancel)
+                Continue For
+            End If
+            Script.Remove(rule)
+            ' Acted on after this tick, so that a window that an action opens is answered in turn.
+            f.BeginInvoke(New Action(Sub() Perform(f, rule)))
+        Next
+    End Sub
+
+    Private Sub Perform(ByVal f As Form, ByVal rule() As String)
+            For Each action As String In rule.Skip(1)
+                Dim verb As String = action.Split(" "c)(0)
+                Dim arg As String = action.Substring(verb.Length).Trim()
+                Select Case verb
+                    Case "set"
+                        Dim name As String = arg.Split("="c)(0)
+                        f.Controls.Find(name, True)(0).Text = arg.Substring(name.Length + 1)
+                    Case "click"
+                        CType(f.Controls.Find(arg, True)(0), Button).PerformClick()
+                    Case "result"
+                        f.DialogResult = CType([Enum].Parse(GetType(DialogResult), arg), DialogResult)
+                End Select
+            Next
+    End Sub
+End Module
