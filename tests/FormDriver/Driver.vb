@@ -3,7 +3,9 @@
 ' program's Application.StartupPath is that folder. Each modal window that the program opens is
 ' written to the log (DRIVER_LOG: type, title and the texts of its controls) and answered by the first
 ' unused line of the script (DRIVER_SCRIPT) whose first field is the window's type name or title:
-'   <type or title> TAB set <control>=<text> TAB click <button> TAB result OK|Cancel ...
+'   <type or title> TAB set <control>=<text> TAB click <button> TAB call <Type>.<Method> TAB result OK|Cancel ...
+' "call" runs a Public Shared Function (form As Form) As String of the test assembly named by
+' DRIVER_SCENARIO inside the program, on its window thread, and logs what it returns (or its error).
 ' A modal window that no line answers is closed with Cancel (a message box with OK).
 Imports System.Reflection
 
@@ -75,6 +77,14 @@ Module Driver
                         f.Controls.Find(name, True)(0).Text = arg.Substring(name.Length + 1)
                     Case "click"
                         CType(f.Controls.Find(arg, True)(0), Button).PerformClick()
+                    Case "call"
+                        Dim dot As Integer = arg.LastIndexOf("."c)
+                        Dim scenario As Assembly = Assembly.LoadFrom(Environment.GetEnvironmentVariable("DRIVER_SCENARIO"))
+                        Try
+                            Log("CALL " & arg & " => " & CStr(scenario.GetType(arg.Substring(0, dot), True).GetMethod(arg.Substring(dot + 1)).Invoke(Nothing, New Object() {f})))
+                        Catch ex As TargetInvocationException
+                            Log("ERROR " & arg & " => " & ex.InnerException.ToString())
+                        End Try
                     Case "result"
                         f.DialogResult = CType([Enum].Parse(GetType(DialogResult), arg), DialogResult)
                 End Select

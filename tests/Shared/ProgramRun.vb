@@ -40,6 +40,7 @@ Public Module ProgramRun
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         info.EnvironmentVariables("DRIVER_LOG") = logFile
         info.EnvironmentVariables("DRIVER_SCRIPT") = scriptFile
+        info.EnvironmentVariables("DRIVER_SCENARIO") = New Uri(Reflection.Assembly.GetExecutingAssembly().CodeBase).LocalPath
         Using p As Process = Process.Start(info)
             If Not p.WaitForExit(90000) Then
                 p.Kill()
