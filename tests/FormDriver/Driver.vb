@@ -67,6 +67,16 @@ Module Driver
         Next
     End Sub
 
+    ' A control by its name, or else the first one of that type (a window that names none of its controls).
+    Private Function Find(ByVal parent As Control, ByVal name As String) As Control
+        For Each c As Control In parent.Controls
+            If c.Name = name OrElse (c.Name = "" AndAlso c.GetType().Name = name) Then Return c
+            Dim inner As Control = Find(c, name)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
     Private Sub Perform(ByVal f As Form, ByVal rule() As String)
             For Each action As String In rule.Skip(1)
                 Dim verb As String = action.Split(" "c)(0)
@@ -74,9 +84,9 @@ Module Driver
                 Select Case verb
                     Case "set"
                         Dim name As String = arg.Split("="c)(0)
-                        f.Controls.Find(name, True)(0).Text = arg.Substring(name.Length + 1)
+                        Find(f, name).Text = arg.Substring(name.Length + 1)
                     Case "click"
-                        CType(f.Controls.Find(arg, True)(0), Button).PerformClick()
+                        CType(Find(f, arg), Button).PerformClick()
                     Case "call"
                         Dim dot As Integer = arg.LastIndexOf("."c)
                         Dim scenario As Assembly = Assembly.LoadFrom(Environment.GetEnvironmentVariable("DRIVER_SCENARIO"))
