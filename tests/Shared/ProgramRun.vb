@@ -3,6 +3,9 @@
 Imports System.Net
 Imports System.Net.Sockets
 
+' The programs share one X display: the tests run them one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Module ProgramRun
     ' The folder that the programs build into.
     Public ReadOnly Property BinFolder As String
@@ -37,17 +40,21 @@ Public Module ProgramRun
         Dim info As New ProcessStartInfo("mono", "FormDriver.exe " & program & String.Concat(args.Select(Function(a) " """ & a & """")))
         info.WorkingDirectory = folder
         info.UseShellExecute = False
+        info.RedirectStandardError = True
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         info.EnvironmentVariables("DRIVER_LOG") = logFile
         info.EnvironmentVariables("DRIVER_SCRIPT") = scriptFile
         info.EnvironmentVariables("DRIVER_SCENARIO") = New Uri(Reflection.Assembly.GetExecutingAssembly().CodeBase).LocalPath
         Using p As Process = Process.Start(info)
+            Dim errors As Threading.Tasks.Task(Of String) = p.StandardError.ReadToEndAsync()
             If Not p.WaitForExit(90000) Then
                 p.Kill()
                 Throw New TimeoutException(program & " did not end: " & IO.File.ReadAllText(logFile))
             End If
+            Dim log As String = IO.File.ReadAllText(logFile)
+            If Not log.EndsWith("EXIT" & vbLf) Then Throw New InvalidOperationException(program & " ended abnormally: " & log & errors.Result)
+            Return log
         End Using
-        Return IO.File.ReadAllText(logFile)
     End Function
 
     Public Function FreePort() As Integer
