@@ -650,7 +650,7 @@ Module ModMPS
     Public Function SetFinished(ByVal WorkCenterID As Integer, ByVal StartTime As Date) As Boolean
         If EasyUser.CheckEnabledExtend("SetFinished", True, 0) = False Then Exit Function
         Dim sSQL As String = "Select IsNull(FStart,0) from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime='" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "'"
-        If Not Cnn.GetSingleValue(sSQL) Then
+        If Not CBool(Cnn.GetSingleValue(sSQL)) Then
             MsgBox("指定工作块还未开工，请先置开工！", MsgBoxStyle.Exclamation, "提示")
         Else
             sSQL = "Select IsNull(FFinished,0) from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime='" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "'"

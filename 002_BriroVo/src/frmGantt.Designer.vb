@@ -73,7 +73,6 @@ Partial Class frmGantt
         Me.GanttChart1.RowHeight = 30
         Me.GanttChart1.RuleBackColor = System.Drawing.Color.LightGreen
         Me.GanttChart1.Size = New System.Drawing.Size(824, 486)
-        Me.GanttChart1.StartDate = New Date(2009, 10, 13, 0, 0, 0, 0)
         Me.GanttChart1.TabIndex = 3
         Me.GanttChart1.Zoom = Global.BriroVo.ZoomEnum.Hours12
         '

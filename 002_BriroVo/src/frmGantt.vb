@@ -33,7 +33,7 @@ Friend Class frmGantt
         End If
 
         sql = "Select Top 1 FStartTime from WorkCenter_MPS Where FSaleOrderBillID=" & CLng(cmbSaleOrder.Value) & " Order by FStartTime"
-        GanttChart1.StartDate = CDate(ModMPS.Cnn.GetSingleValue(sql))
+        GanttChart1.StartDate = CDate(ModMPS.Cnn.GetSingleValue(sql)).Date
         ' A year of 1 is the default Date and is taken to mean the order has no schedule rows, so
         ' no rows are added.
         If GanttChart1.StartDate.Year = 1 Then

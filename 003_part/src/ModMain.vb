@@ -162,12 +162,13 @@ Module ModMain
                 ' parents or orders builds up in one row.
                 I = Grid.FindRow(Row("FMaterielID"), 0, "FMaterielID", False, True, True)
                 If I = -1 Then
-                    ' A new row gets only FRequNumber. An existing row gets the amount added to
+                    ' A new row starts FRequNumber and FManuNumber at the amount. An existing row gets the amount added to
                     ' both FRequNumber and FManuNumber.
                     I = Grid.Rows.Insert()
                     Grid.Cells(I, "FSaleOrderBillID", , True) = SaleOrderBillID
                     Grid.Cells(I, "FMaterielID", , True) = Row("FMaterielID")
                     Grid.Cells(I, "FRequNumber") = Number * Row("FNumber")
+                    Grid.Cells(I, "FManuNumber") = Number * Row("FNumber")
                     Grid.Cells(I, "FDetail") = 1
                 Else
                     Grid.Cells(I, "FRequNumber") = Grid.Cells(I, "FRequNumber", , True) + (Number * Row("FNumber"))

@@ -21,6 +21,7 @@ Namespace Easy.Win
 
         Public Event AfterDragRow(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.DragRowColEventArgs)
         Public Event BeforeDragRow(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.DragRowColEventArgs)
+        Friend Event CellSet(ByVal grid As EasyGrid, ByVal row As Integer, ByVal col As Integer, ByVal oldValue As Object, ByVal newValue As Object)
 
         Public Sub New()
             m_Rows = New EasyGridRows(Me) : m_Cols = New EasyGridCols(Me)
@@ -43,25 +44,31 @@ Namespace Easy.Win
         ''' <summary>Runs the SourceString again with the last filter, keeping the current row where it can.</summary>
         Public Sub RefreshData()
             If Connection Is Nothing OrElse String.IsNullOrEmpty(SourceString) Then Exit Sub
-            Dim sql As String = SourceString
-            If sql.Contains("@") Then sql = sql.Replace("@", m_Filter) Else sql &= " " & m_Filter
             Dim keep As Integer = Row
-            Bind(Connection.GetDataTable(sql))
+            Bind(Connection.GetDataTable(QuerySql()))
             If keep >= 0 AndAlso keep < m_Table.Rows.Count Then Row = keep
         End Sub
-        ''' <summary>Reloads one row; the plain grid reloads all rows and keeps the current one.</summary>
+        ''' <summary>Reads one row again: the row of the query (last filter) whose key fields (comma-separated) match it.</summary>
         Public Sub RetrieveRow(ByVal row As Integer, ByVal keyFields As String, ByVal x As Object)
-            RefreshData()
+            If Connection Is Nothing OrElse row < 0 OrElse row >= m_Table.Rows.Count Then Exit Sub
+            Dim keys() As String = keyFields.Split(","c)
+            For Each r As DataRow In Connection.GetDataTable(QuerySql()).Rows
+                If Not keys.All(Function(k) Object.Equals(r(k.Trim), m_Table.Rows(row)(k.Trim))) Then Continue For
+                For Each c As DataColumn In r.Table.Columns
+                    m_Table.Rows(row)(c.ColumnName) = r(c)
+                Next
+                Exit Sub
+            Next
         End Sub
+        Private Function QuerySql() As String
+            If SourceString.Contains("@") Then Return SourceString.Replace("@", m_Filter)
+            Return SourceString & " " & m_Filter
+        End Function
 
         ''' <summary>Shows a table (the framework's own components fill grids through this).</summary>
         Friend Sub Bind(ByVal table As DataTable)
             m_Table = table
             m_Deleted = table.Clone()
-            m_View.DataSource = m_Table
-            For Each col As DataGridViewColumn In m_View.Columns
-                col.SortMode = DataGridViewColumnSortMode.NotSortable
-            Next
             ApplySetting()
         End Sub
         Friend ReadOnly Property Table() As DataTable
@@ -79,7 +86,7 @@ Namespace Easy.Win
                 Return m_View
             End Get
         End Property
-        ''' <summary>The user's grid setting: "column:width;..." of the visible columns ("" = all).</summary>
+        ''' <summary>The user's grid setting: "column:width;..." of the visible columns in their order ("" = all).</summary>
         Friend Property Setting() As String
             Get
                 Return m_Setting
@@ -89,14 +96,19 @@ Namespace Easy.Win
                 ApplySetting()
             End Set
         End Property
+        ' The set columns go first in the table, in their order (the view's columns follow it), the others are hidden.
         Private Sub ApplySetting()
-            If m_Setting = "" Then Exit Sub
             Dim widths As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
             For Each part As String In m_Setting.Split(";"c)
                 Dim kv() As String = part.Split(":"c)
-                If kv(0) <> "" Then widths(kv(0)) = If(kv.Length > 1, CInt(Val(kv(1))), 0)
+                If Not m_Table.Columns.Contains(kv(0)) Then Continue For
+                m_Table.Columns(kv(0)).SetOrdinal(widths.Count)
+                widths(kv(0)) = If(kv.Length > 1, CInt(Val(kv(1))), 0)
             Next
+            m_View.DataSource = Nothing : m_View.DataSource = m_Table
             For Each col As DataGridViewColumn In m_View.Columns
+                col.SortMode = DataGridViewColumnSortMode.NotSortable
+                If m_Setting = "" Then Continue For
                 col.Visible = widths.ContainsKey(col.Name)
                 If col.Visible AndAlso widths(col.Name) > 0 Then col.Width = widths(col.Name)
             Next
@@ -126,7 +138,10 @@ Namespace Easy.Win
             End Get
             Set(ByVal value As Object)
                 Dim r As DataRow = BufferRow(row, buffer)
+                Dim old As Object = r(col)
                 r(col) = If(value Is Nothing, DBNull.Value, value)
+                ' Set with the fourth argument True, a changed cell is reported (the bill window raises GridItemChanged).
+                If b AndAlso buffer = BufferNameEnum.Primary AndAlso Not Equals(old, r(col)) Then RaiseEvent CellSet(Me, m_Table.Rows.IndexOf(r), r.Table.Columns(col).Ordinal, ToValue(old), ToValue(r(col)))
             End Set
         End Property
 

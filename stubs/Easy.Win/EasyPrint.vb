@@ -1,5 +1,6 @@
 ' Stand-in for the vendor framework's print component Easy.Win.EasyPrint: preview, print and export of
-' a grid's visible columns as a plain table under a title and a condition line.
+' a grid's visible columns as a plain table under a title and a condition line. A machine without a
+' printer prints to image files instead.
 ' Connection and user are process-wide (Shared), as in EasyUser.
 Namespace Easy.Win.EasyPrint
 
@@ -24,15 +25,33 @@ Namespace Easy.Win.EasyPrint
             End Set
         End Property
 
+        ''' <summary>Shows the pages (as they print on A4) in a preview window.</summary>
         Public Sub Preview(ByVal key As String, ByVal grid As EasyGrid, ByVal title As String, ByVal condition As String, ByVal a As Object, ByVal b As Object, ByVal c As Object, ByVal d As Object, ByVal e As Object)
-            Using doc As New GridDocument(grid, title, condition), dlg As New PrintPreviewDialog
-                dlg.Document = doc : dlg.Text = title
-                dlg.ShowDialog()
+            Using doc As New GridDocument(grid, title, condition), fm As New Form, pages As New FlowLayoutPanel
+                fm.Text = title & " - 打印预览" : fm.Size = New System.Drawing.Size(900, 700) : fm.StartPosition = FormStartPosition.CenterParent
+                pages.Name = "pnlPages" : pages.Dock = DockStyle.Fill : pages.AutoScroll = True : pages.BackColor = System.Drawing.Color.Gray
+                For Each page As System.Drawing.Bitmap In doc.Pages()
+                    pages.Controls.Add(New PictureBox With {.Image = page, .SizeMode = PictureBoxSizeMode.AutoSize})
+                Next
+                fm.Controls.Add(pages) : fm.KeyPreview = True
+                AddHandler fm.KeyDown, Sub(sender, k) If k.KeyCode = Keys.Escape Then fm.Close()
+                fm.ShowDialog()
             End Using
         End Sub
         ''' <param name="showDialog">True: the printer is chosen in the print dialog first</param>
         Public Sub Print(ByVal key As String, ByVal grid As EasyGrid, ByVal title As String, ByVal condition As String, ByVal a As Object, ByVal b As Object, ByVal c As Object, ByVal d As Object, ByVal e As Object, ByVal showDialog As Boolean)
             Using doc As New GridDocument(grid, title, condition), dlg As New PrintDialog
+                If System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count = 0 Then
+                    ' No printer on this machine: the pages go to image files in the folder "Print" beside the program.
+                    Dim dir As String = IO.Path.Combine(Application.StartupPath, "Print")
+                    IO.Directory.CreateDirectory(dir)
+                    Dim pages As List(Of System.Drawing.Bitmap) = doc.Pages()
+                    For i As Integer = 0 To pages.Count - 1
+                        pages(i).Save(IO.Path.Combine(dir, title & "_" & (i + 1) & ".png"), System.Drawing.Imaging.ImageFormat.Png)
+                    Next
+                    MsgBox("本机没有打印机，已打印到文件：" & IO.Path.Combine(dir, title & "_1.png") & If(pages.Count > 1, " 等 " & pages.Count & " 页", ""), MsgBoxStyle.Information, "提示")
+                    Exit Sub
+                End If
                 dlg.Document = doc
                 If showDialog AndAlso dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
                 doc.Print()
@@ -80,6 +99,23 @@ Namespace Easy.Win.EasyPrint
                 result.Add(cols.ConvertAll(Function(col) CStr(r.Cells(col.Index).FormattedValue & "")).ToArray())
             Next
             Return result
+        End Function
+        ''' <summary>The pages drawn on A4 images (100 dpi, margins of an inch), as the preview shows them.</summary>
+        Friend Function Pages() As List(Of System.Drawing.Bitmap)
+            Dim result As New List(Of System.Drawing.Bitmap)
+            m_Next = 1
+            Do
+                Dim page As New System.Drawing.Bitmap(827, 1169)
+                page.SetResolution(100, 100)
+                Dim e As System.Drawing.Printing.PrintPageEventArgs
+                Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(page)
+                    g.Clear(System.Drawing.Color.White)
+                    e = New System.Drawing.Printing.PrintPageEventArgs(g, New System.Drawing.Rectangle(100, 100, 627, 969), New System.Drawing.Rectangle(0, 0, 827, 1169), Nothing)
+                    OnPrintPage(e)
+                End Using
+                result.Add(page)
+                If Not e.HasMorePages Then Return result
+            Loop
         End Function
         Protected Overrides Sub OnBeginPrint(ByVal e As System.Drawing.Printing.PrintEventArgs)
             MyBase.OnBeginPrint(e)

@@ -45,10 +45,15 @@ Namespace Easy.Win.EasyReport
             End Get
         End Property
 
-        ''' <summary>The framework's report window for a report (opened from the menu).</summary>
+        ''' <summary>The framework's report window for a report (opened from the menu): the rows of its SQL (Sys_Report).</summary>
         Friend Sub ShowReport(ByVal reportID As String)
-            Dim fm As New EasyWindow("报表 - " & reportID, AddressOf s_Events.RaiseHelpOrAbout)
+            Dim def As DataTable = Connection.GetDataTable("Select FName,FSQL from Sys_Report Where FID=@p0", reportID)
+            If def.Rows.Count = 0 Then MsgBox("没有定义报表：" & reportID, MsgBoxStyle.Exclamation, "提示") : Exit Sub
+            Dim fm As New EasyWindow("报表 - " & CStr(def.Rows(0)("FName")), AddressOf s_Events.RaiseHelpOrAbout)
             fm.Grid.AllowEditing = False
+            fm.Grid.Connection = Connection : fm.Grid.SourceString = CStr(def.Rows(0)("FSQL"))
+            fm.Grid.Retrieve()
+            fm.AddCommand("刷新", "cmdRefresh", AddressOf fm.Grid.RefreshData)
             fm.ShowDialog()
             fm.Dispose()
         End Sub

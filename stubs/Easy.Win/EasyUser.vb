@@ -339,27 +339,45 @@ Namespace Easy.Win.EasyUser
             Next
         End Sub
 
-        ' ---- grid settings (Sys_GridSetting: the visible columns and their widths, per user and key) ----
+        ' ---- grid settings (Sys_GridSetting: the visible columns, their order and widths, per user and key) ----
         Public Sub ReadGridSetting(ByVal grid As EasyGrid, ByVal key As String)
             If s_Cnn Is Nothing Then Exit Sub
             Dim dt As DataTable = s_Cnn.GetDataTable("Select FSetting from Sys_GridSetting Where FUserID=@p0 And FKey=@p1", s_UserID, key)
             grid.Setting = If(dt.Rows.Count > 0, CStr(dt.Rows(0)(0)), "")
         End Sub
+        ''' <summary>The column settings dialog: which columns show (checked), their order (up/down) and width; kept per user and key.</summary>
         Public Sub GridSet(ByVal grid As EasyGrid, ByVal key As String, ByVal b1 As Boolean, ByVal b2 As Boolean, ByVal b3 As Boolean, ByVal b4 As Boolean)
-            Dim fm As New Form, lst As New CheckedListBox, btnOK As New Button
+            Dim fm As New Form, lst As New CheckedListBox, txtWidth As New NumericUpDown
+            Dim btnUp As New Button, btnDown As New Button, btnOK As New Button, btnCancel As New Button
             fm.Text = "表格设置" : fm.FormBorderStyle = FormBorderStyle.FixedDialog : fm.StartPosition = FormStartPosition.CenterParent
-            fm.MinimizeBox = False : fm.MaximizeBox = False : fm.ClientSize = New System.Drawing.Size(260, 320)
-            lst.SetBounds(8, 8, 244, 270) : lst.CheckOnClick = True
-            btnOK.Text = "确定" : btnOK.SetBounds(170, 286, 80, 26) : btnOK.DialogResult = DialogResult.OK
-            fm.Controls.AddRange(New Control() {lst, btnOK}) : fm.AcceptButton = btnOK
+            fm.MinimizeBox = False : fm.MaximizeBox = False : fm.ClientSize = New System.Drawing.Size(300, 320)
+            lst.Name = "lstColumns" : lst.SetBounds(8, 8, 200, 270) : lst.CheckOnClick = True
+            txtWidth.Name = "txtWidth" : txtWidth.SetBounds(216, 8, 76, 21) : txtWidth.Maximum = 2000
+            btnUp.Name = "btnUp" : btnUp.Text = "上移" : btnUp.SetBounds(216, 40, 76, 26)
+            btnDown.Name = "btnDown" : btnDown.Text = "下移" : btnDown.SetBounds(216, 72, 76, 26)
+            btnOK.Name = "btnOK" : btnOK.Text = "确定" : btnOK.SetBounds(126, 286, 80, 26) : btnOK.DialogResult = DialogResult.OK
+            btnCancel.Name = "btnCancel" : btnCancel.Text = "取消" : btnCancel.SetBounds(212, 286, 80, 26) : btnCancel.DialogResult = DialogResult.Cancel
+            fm.Controls.AddRange(New Control() {lst, txtWidth, btnUp, btnDown, btnOK, btnCancel}) : fm.AcceptButton = btnOK : fm.CancelButton = btnCancel
+            Dim widths As New Dictionary(Of String, Integer)
             For Each col As DataGridViewColumn In grid.View.Columns
-                lst.Items.Add(col.Name, col.Visible)
+                lst.Items.Add(col.Name, col.Visible) : widths(col.Name) = col.Width
             Next
+            AddHandler lst.SelectedIndexChanged, Sub() If lst.SelectedIndex >= 0 Then txtWidth.Value = Math.Min(widths(CStr(lst.SelectedItem)), 2000)
+            AddHandler txtWidth.ValueChanged, Sub() If lst.SelectedIndex >= 0 Then widths(CStr(lst.SelectedItem)) = CInt(txtWidth.Value)
+            Dim move As Action(Of Integer) = Sub(d)
+                                                 Dim i As Integer = lst.SelectedIndex
+                                                 If i < 0 OrElse i + d < 0 OrElse i + d >= lst.Items.Count Then Exit Sub
+                                                 Dim item As Object = lst.Items(i), chk As Boolean = lst.GetItemChecked(i)
+                                                 lst.Items.RemoveAt(i) : lst.Items.Insert(i + d, item)
+                                                 lst.SetItemChecked(i + d, chk) : lst.SelectedIndex = i + d
+                                             End Sub
+            AddHandler btnUp.Click, Sub() move(-1)
+            AddHandler btnDown.Click, Sub() move(1)
             SetSkin(fm)
             If fm.ShowDialog() = DialogResult.OK Then
                 Dim parts As New List(Of String)
                 For i As Integer = 0 To lst.Items.Count - 1
-                    If lst.GetItemChecked(i) Then parts.Add(CStr(lst.Items(i)) & ":" & grid.View.Columns(CStr(lst.Items(i))).Width)
+                    If lst.GetItemChecked(i) Then parts.Add(CStr(lst.Items(i)) & ":" & widths(CStr(lst.Items(i))))
                 Next
                 grid.Setting = String.Join(";", parts.ToArray())
                 If s_Cnn IsNot Nothing Then

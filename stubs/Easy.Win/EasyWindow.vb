@@ -20,6 +20,11 @@ Namespace Easy.Win
             Controls.Add(Grid) : Controls.Add(Tools)
             If EasyUser.EasyUser.CurrentSkin IsNot Nothing Then EasyUser.EasyUser.ApplySkin(Me, EasyUser.EasyUser.CurrentSkin)
         End Sub
+        ''' <summary>Adds a command to the tool strip, before help / about / close.</summary>
+        Friend Sub AddCommand(ByVal text As String, ByVal name As String, ByVal action As Action)
+            Dim item As New ToolStripButton(text, Nothing, Sub() action()) With {.Name = name}
+            Tools.Items.Insert(Tools.Items.IndexOfKey("cmdHelp"), item)
+        End Sub
         Private Sub HelpOrAbout(ByVal about As Boolean)
             If m_RaiseHelpOrAbout(Me, about) Then EasyUser.EasyUser.ShowDefaultHelpOrAbout(about)
         End Sub

@@ -30,7 +30,7 @@ Namespace Easy.Win.Input
         Inherits Control
         Private ReadOnly m_Label As New Label
         Private m_Editor As Control
-        Private m_Last As Object, m_Original As Object
+        Private m_Last As Object, m_Original As Object, m_ShowLabel As Boolean = True
 
         Public Event ValueChanged(ByVal sender As Object, ByVal e As ValueChangedEventArgs)
 
@@ -52,10 +52,10 @@ Namespace Easy.Win.Input
         End Property
         Public Property ShowLabel() As Boolean
             Get
-                Return m_Label.Visible
+                Return m_ShowLabel
             End Get
             Set(ByVal value As Boolean)
-                m_Label.Visible = value : PerformLayout()
+                m_ShowLabel = value : m_Label.Visible = value : PerformLayout()
             End Set
         End Property
         ''' <summary>The value the control starts with.</summary>
@@ -94,7 +94,7 @@ Namespace Easy.Win.Input
 
         Protected Overrides Sub OnLayout(ByVal levent As LayoutEventArgs)
             MyBase.OnLayout(levent)
-            Dim x As Integer = If(m_Label.Visible, m_Label.PreferredWidth + 2, 0)
+            Dim x As Integer = If(m_ShowLabel, m_Label.PreferredWidth + 2, 0)
             m_Label.SetBounds(0, 0, x, Height)
             m_Editor.SetBounds(x, 0, Math.Max(Width - x, 10), Height)
             If m_Editor.Height < Height Then m_Editor.Top = (Height - m_Editor.Height) \ 2
