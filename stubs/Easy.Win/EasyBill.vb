@@ -231,26 +231,8 @@ Namespace Easy.Win.EasyBill
     End Class
 
     Public Class EasyBill
-        Private Shared s_Cnn As EasyDBConnection, s_UserID As Integer
+        Inherits EasyComponent
         Private Shared ReadOnly s_Events As New EventHandler
-
-        ''' <summary>The connection given by the program, else the login's.</summary>
-        Public Property Connection() As EasyDBConnection
-            Get
-                Return If(s_Cnn, EasyUser.EasyUser.Cnn)
-            End Get
-            Set(ByVal value As EasyDBConnection)
-                s_Cnn = value
-            End Set
-        End Property
-        Public Property UserID() As Integer
-            Get
-                Return If(s_UserID <> 0, s_UserID, EasyUser.EasyUser.UserID)
-            End Get
-            Set(ByVal value As Integer)
-                s_UserID = value
-            End Set
-        End Property
         Public ReadOnly Property EventHandler() As EventHandler
             Get
                 Return s_Events

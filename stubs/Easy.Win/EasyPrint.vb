@@ -5,25 +5,7 @@
 Namespace Easy.Win.EasyPrint
 
     Public Class EasyPrint
-        Private Shared s_Cnn As EasyDBConnection, s_UserID As Integer
-
-        ''' <summary>The connection given by the program, else the login's.</summary>
-        Public Property Connection() As EasyDBConnection
-            Get
-                Return If(s_Cnn, EasyUser.EasyUser.Cnn)
-            End Get
-            Set(ByVal value As EasyDBConnection)
-                s_Cnn = value
-            End Set
-        End Property
-        Public Property UserID() As Integer
-            Get
-                Return If(s_UserID <> 0, s_UserID, EasyUser.EasyUser.UserID)
-            End Get
-            Set(ByVal value As Integer)
-                s_UserID = value
-            End Set
-        End Property
+        Inherits EasyComponent
 
         ''' <summary>Shows the pages (as they print on A4) in a preview window.</summary>
         Public Sub Preview(ByVal key As String, ByVal grid As EasyGrid, ByVal title As String, ByVal condition As String, ByVal a As Object, ByVal b As Object, ByVal c As Object, ByVal d As Object, ByVal e As Object)

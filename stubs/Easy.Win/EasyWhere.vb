@@ -9,24 +9,6 @@ Namespace Easy.Win.EasyWhere
     End Enum
 
     Public Class EasyWhere
-        Private Shared s_Cnn As EasyDBConnection, s_UserID As Integer
-
-        ''' <summary>The connection given by the program, else the login's.</summary>
-        Public Property Connection() As EasyDBConnection
-            Get
-                Return If(s_Cnn, EasyUser.EasyUser.Cnn)
-            End Get
-            Set(ByVal value As EasyDBConnection)
-                s_Cnn = value
-            End Set
-        End Property
-        Public Property UserID() As Integer
-            Get
-                Return If(s_UserID <> 0, s_UserID, EasyUser.EasyUser.UserID)
-            End Get
-            Set(ByVal value As Integer)
-                s_UserID = value
-            End Set
-        End Property
+        Inherits EasyComponent
     End Class
 End Namespace
