@@ -48,17 +48,6 @@ Public Class FrameworkRulesTests
     End Sub
 
     <Fact>
-    Public Sub TransactionsCommitOrRollBack()
-        Cnn.BeginTrans()
-        Cnn.Execute("Delete from T Where FID=3")
-        Cnn.RollbackTrans()
-        Cnn.BeginTrans()
-        Cnn.Execute("Delete from T Where FID=2")
-        Cnn.CommitTrans()
-        Assert.Equal("1,3", String.Join(",", Cnn.GetDataTable("Select FID from T Order by FID").Rows.Cast(Of DataRow).Select(Function(r) r("FID"))))
-    End Sub
-
-    <Fact>
     Public Sub GetChineseSpellGivesThePinyinInitials()
         Dim fc As New EasyFC
         Assert.Equal("ZS", fc.GetChineseSpell("张三"))

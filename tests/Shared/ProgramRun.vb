@@ -72,6 +72,8 @@ Public Class FtpServer
     Public ReadOnly Root As String = IO.Path.Combine(IO.Path.GetTempPath(), "ftp-" & Guid.NewGuid().ToString("N"))
     Public ReadOnly Port As Integer = FreePort()
     Private ReadOnly _process As Process
+    ' What the server printed (its log of logins and transfers).
+    Public ReadOnly Log As New Text.StringBuilder
 
     Public Sub New(Optional ByVal user As String = "", Optional ByVal password As String = "")
         IO.Directory.CreateDirectory(Root)
@@ -79,6 +81,11 @@ Public Class FtpServer
         If user <> "" Then args &= " -u " & user & " -P """ & password & """"
         Dim info As New ProcessStartInfo("/usr/bin/python3", args) With {.UseShellExecute = False, .RedirectStandardError = True, .RedirectStandardOutput = True}
         _process = Process.Start(info)
+        AddHandler _process.ErrorDataReceived, Sub(sender, e)
+                                                   SyncLock Log
+                                                       Log.AppendLine(e.Data)
+                                                   End SyncLock
+                                               End Sub
         _process.BeginErrorReadLine()
         _process.BeginOutputReadLine()
         For i As Integer = 1 To 100

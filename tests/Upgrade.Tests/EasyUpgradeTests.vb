@@ -37,21 +37,20 @@ Public Class EasyUpgradeTests
                 "frmUpdateSet" & vbTab & "set txtFtpServer=" & server.Address & vbTab & "set txtFtpSoftDir=soft" & vbTab & "set txtFtpUser=tester" & vbTab & "set txtFtpPWD=秘密pw" & vbTab & "click btnOK")
             ' Start.exe, started in server mode, logs in with the decrypted password and reads the folder:
             ' the folder has no Update.ini yet, so it ends quietly with an empty UpdateTemp.
-            Dim upload As String = Path.Combine(server.Root, "soft", "a.txt")
             Dim log As String = Run(dir, "EasyUpgrade.exe", "frmUpdate" & vbTab & "click btnUpdateOnline" & vbTab & "result Cancel")
             Assert.DoesNotContain("MessageBoxForm", log)
-            Dim started As Process = WaitForStart(dir)
-            Assert.True(Directory.Exists(Path.Combine(dir, "UpdateTemp")))
+            Assert.True(StartEnded(dir))
+            Assert.Contains("USER 'tester' logged in", server.Log.ToString())
         End Using
     End Sub
 
     ' Waits until the Start.exe that EasyUpgrade started has made its UpdateTemp folder and ended.
-    Private Function WaitForStart(ByVal dir As String) As Process
+    Private Function StartEnded(ByVal dir As String) As Boolean
         For i As Integer = 1 To 100
-            If Directory.Exists(Path.Combine(dir, "UpdateTemp")) AndAlso Not Process.GetProcesses().Any(Function(p) CommandLine(p).Contains(dir & "/Start.exe")) Then Return Nothing
+            If Directory.Exists(Path.Combine(dir, "UpdateTemp")) AndAlso Not Process.GetProcesses().Any(Function(p) CommandLine(p).Contains(dir & "/Start.exe")) Then Return True
             Threading.Thread.Sleep(200)
         Next
-        Return Nothing
+        Return False
     End Function
 
     Private Function CommandLine(ByVal p As Process) As String
