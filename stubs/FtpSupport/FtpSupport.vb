@@ -1,7 +1,6 @@
 ' Stand-in for the FtpSupport library that Start.exe uses: the FTP client members
 ' that 004_Start calls, doing the work through System.Net's FtpWebRequest.
 ' A server written as host:port is reached on that port.
-Imports System.Text.RegularExpressions
 
 Namespace FtpSupport
 

@@ -1,7 +1,5 @@
 ' Scenarios that FormDriver runs inside part.exe on its window thread ("call" lines): they use the
 ' windows as a user would (menus, buttons, the boards' mouse events and context menus).
-Imports System.Reflection
-Imports C1.Win.C1Command
 
 Public Class Jobs
     Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance

@@ -2,7 +2,6 @@
 ' Centres 1 and 3 work the day class (08-12, 13-17), centre 2 the night class (22:00-06:00, 07-11);
 ' procedure 1 takes 0.5 h a piece of material 1, on centre 1 only; the approved plan MP001 of the sale
 ' order SO001 holds 10 of material 1 by procedure 1 and 20 of material 2 by procedure 2 (no hours).
-Imports System.Reflection
 Friend Module Plan
     Private Const Master As String =
         "INSERT INTO Base_Work_Class(FID,FCode,FName) VALUES (1,'01','白班'),(2,'02','夜班');" &

@@ -7,7 +7,6 @@
 ' "call" runs a Public Shared Function (form As Form) As String of the test assembly named by
 ' DRIVER_SCENARIO inside the program, on its window thread, and logs what it returns (or its error).
 ' A modal window that no line answers is closed with Cancel (a message box with OK).
-Imports System.Reflection
 
 Module Driver
     Private ReadOnly Script As New List(Of String())

@@ -1,5 +1,4 @@
 ' P2-P5: the bill rules of part.exe (ModMain's bill handlers), raised by the framework's bill window, opened from the menu.
-Imports Easy.Win
 
 Public Class BillTests
     Private Const Login As String = "frmLogin" & vbTab & "set txtUser=admin" & vbTab & "click btnOK" & vbLf

@@ -1,7 +1,5 @@
 ' The framework rules that the project's code rests on: its SQL Server statements run on SQLite as
 ' written, and the pinyin initials.
-Imports Easy.Win
-Imports System.Globalization
 
 Public Class FrameworkRulesTests
     Private ReadOnly Cnn As New EasyDBConnection(Path.Combine(Path.GetTempPath(), "rules-" & Guid.NewGuid().ToString("N") & ".db"))

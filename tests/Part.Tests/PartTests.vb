@@ -1,5 +1,4 @@
 ' P1 (login, main window, menu, exit), the trial, and the framework rules that part.exe rests on.
-Imports Easy.Win
 
 Public Class PartTests
     Private Const Login As String = "frmLogin" & vbTab & "set txtUser=admin" & vbTab & "click btnOK" & vbLf

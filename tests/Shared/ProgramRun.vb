@@ -1,7 +1,5 @@
 ' Test helper: runs a built program as a user would, in a folder of its own, through FormDriver.exe
 ' (which answers the program's windows by a script and logs them), and serves FTP folders on this machine.
-Imports System.Net
-Imports System.Net.Sockets
 
 ' The programs share one X display: the tests run them one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
