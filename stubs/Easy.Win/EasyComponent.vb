@@ -1,5 +1,5 @@
 ' Stand-in for the part that the vendor framework's components (EasyBase, EasyBill, EasyWhere,
-' EasyReport, EasyPrint) share: the connection and user id that the program hands them, the same
+' EasyReport, EasyPrint, MainMenu.EasyMenu) share: the connection and user id that the program hands them, the same
 ' for every instance in the process, and the login's where the program gave none.
 Namespace Easy.Win
     Public MustInherit Class EasyComponent

@@ -19,28 +19,10 @@ Namespace Easy.Win.MainMenu
     End Class
 
     Public Class EasyMenu
-        Private m_Cnn As EasyDBConnection, m_UserID As Integer
+        Inherits EasyComponent
         Private m_Strip As MenuStrip
 
         Public Event MenuClick(ByVal sender As Object, ByVal e As MenuClickEventArgs)
-
-        ''' <summary>The connection given by the program, else the login's.</summary>
-        Public Property Connection() As EasyDBConnection
-            Get
-                Return If(m_Cnn, EasyUser.EasyUser.Cnn)
-            End Get
-            Set(ByVal value As EasyDBConnection)
-                m_Cnn = value
-            End Set
-        End Property
-        Public Property UserID() As Integer
-            Get
-                Return If(m_UserID <> 0, m_UserID, EasyUser.EasyUser.UserID)
-            End Get
-            Set(ByVal value As Integer)
-                m_UserID = value
-            End Set
-        End Property
 
         Public Sub CreateMenu(ByVal form As Form)
             m_Strip = New MenuStrip With {.Name = "EasyMenu"}
