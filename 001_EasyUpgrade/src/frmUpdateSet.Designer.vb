@@ -83,7 +83,7 @@ Partial Class frmUpdateSet
         '
         Me.Label4.Location = New System.Drawing.Point(6, 91)
         Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(101, 12)
+        Me.Label4.Size = New System.Drawing.Size(101, 20)
         Me.Label4.TabIndex = 6
         Me.Label4.Text = "升级文件夹："
         Me.Label4.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -92,7 +92,7 @@ Partial Class frmUpdateSet
         '
         Me.Label1.Location = New System.Drawing.Point(6, 17)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(101, 12)
+        Me.Label1.Size = New System.Drawing.Size(101, 20)
         Me.Label1.TabIndex = 0
         Me.Label1.Text = "服务器："
         Me.Label1.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -101,7 +101,7 @@ Partial Class frmUpdateSet
         '
         Me.Label3.Location = New System.Drawing.Point(6, 66)
         Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(101, 12)
+        Me.Label3.Size = New System.Drawing.Size(101, 20)
         Me.Label3.TabIndex = 4
         Me.Label3.Text = "登录密码："
         Me.Label3.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -110,7 +110,7 @@ Partial Class frmUpdateSet
         '
         Me.Label2.Location = New System.Drawing.Point(6, 42)
         Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(101, 12)
+        Me.Label2.Size = New System.Drawing.Size(101, 20)
         Me.Label2.TabIndex = 2
         Me.Label2.Text = "登录用户："
         Me.Label2.TextAlign = System.Drawing.ContentAlignment.TopRight

@@ -304,7 +304,7 @@ Namespace Easy.Win.EasyBase
             Dim gridRow As DataGridViewRow = If(Grid.View.SelectedRows.Count > 0, Grid.View.SelectedRows(0), Grid.View.CurrentRow)
             If gridRow Is Nothing Then Exit Sub
             Dim r As DataRow = CType(gridRow.DataBoundItem, DataRowView).Row
-            If r.RowState = DataRowState.Added Then r.Delete() : Exit Sub
+            If r.RowState = DataRowState.Added Then Grid.View.CancelEdit() : r.Delete() : Exit Sub
             If MsgBox(If(logic, "确定要作废这条资料吗？", "确定要删除这条资料吗？删除后不能恢复。"), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "删除") <> MsgBoxResult.Yes Then Exit Sub
             Dim id As Integer = CInt(r("FItemID"))
             If logic Then
@@ -314,7 +314,7 @@ Namespace Easy.Win.EasyBase
                 If unchanged Then r.AcceptChanges()
             Else
                 m_Cnn.Execute("Delete from " & m_Table & " Where " & m_Key & "=@p0", id)
-                r.Delete() : r.AcceptChanges()
+                Grid.View.CancelEdit() : r.Delete() : r.AcceptChanges()
             End If
             m_Events.RaiseBasicAfterDelete(Me, New EventHandler.BasicDeleteEventArgs(m_ClassID, id, logic))
         End Sub

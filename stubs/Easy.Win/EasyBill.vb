@@ -519,7 +519,7 @@ Namespace Easy.Win.EasyBill
         End Sub
         Private Sub DeleteRow()
             CommitEdits()
-            Dim r As Integer = m_Grid.Row
+            Dim r As Integer = If(m_Grid.View.SelectedRows.Count > 0, m_Grid.View.SelectedRows(0).Index, m_Grid.Row)
             If r < 0 Then Exit Sub
             Dim e As New EventHandler.GridBeforeDeleteRowEventArgs(m_Data, m_Grid, r)
             m_Events.RaiseGridBeforeDeleteRow(Me, e)
