@@ -22,14 +22,33 @@ Module ModUpdate
     Public Function IniWritePSW(ByVal IniFileName As String, _
          ByVal appName As String, ByVal keyName As String, _
          ByVal keyValue As String) As Boolean
-        Return WritePrivateProfileString(appName, keyName, Encrypt(keyValue, _
-           "sdfxcvdg", "9tgcv8wf"), IniFileName)
+        Return WritePrivateProfileString(appName, keyName, Protect(keyValue), IniFileName)
     End Function
 
     Public Function IniWriteString(ByVal IniFileName As String, _
              ByVal appName As String, ByVal keyName As String, _
              ByVal keyValue As String) As Boolean
         Return WritePrivateProfileString(appName, keyName, keyValue, IniFileName)
+    End Function
+
+    ''' <summary>
+    ''' Encrypts a password for the ini file with the key that the system keeps for the current user,
+    ''' so that the program holds no key that opens it.
+    ''' </summary>
+    Public Function Protect(ByVal StrInput As String) As String
+        Return Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.Default.GetBytes(StrInput), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+    End Function
+
+    ''' <summary>
+    ''' Decrypts what Protect wrote; a password that an older Upgrade.ini holds in the DES form is
+    ''' still read.
+    ''' </summary>
+    Public Function Unprotect(ByVal StrInput As String) As String
+        Try
+            Return System.Text.Encoding.Default.GetString(System.Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(StrInput), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+        Catch ex As System.Security.Cryptography.CryptographicException
+            Return Decrypt(StrInput, "sdfxcvdg", "9tgcv8wf")
+        End Try
     End Function
 
     Public Function Encrypt(ByVal StrInput As String, ByVal rgbKey As String, ByVal rgbIV As String) As String

@@ -22,7 +22,7 @@ Public Class frmUpdate
                         strUser = Mid(szLine, i + 1)
                     ElseIf v = "pwd" Then
                         Try
-                            strPwd = Decrypt(Mid(szLine, i + 1), "sdfxcvdg", "9tgcv8wf")
+                            strPwd = Unprotect(Mid(szLine, i + 1))
                         Catch ex As Exception
 
                         End Try
@@ -33,7 +33,7 @@ Public Class frmUpdate
             rd.Close()
             rd = Nothing
             If File.Exists(Application.StartupPath & "\Start.exe") Then
-                System.Diagnostics.Process.Start(Path.Combine(Application.StartupPath, "Start.exe"), "Server " & strServer & " " & strUser & " " & strPwd & " " & strDir)
+                System.Diagnostics.Process.Start(Path.Combine(Application.StartupPath, "Start.exe"), "Server """ & strServer & """ """ & strUser & """ """ & strPwd & """ """ & strDir & """")
             Else
                 MsgBox("缺少应用程序升级组件！", MsgBoxStyle.Exclamation, "提示")
             End If

@@ -14,19 +14,21 @@ Public Class frmUpdateSet
             Dim strItem As String
             While Not strLine Is Nothing
                 lngPosition = InStr(strLine, "=")
-                strItem = LCase(Microsoft.VisualBasic.Left(strLine, lngPosition - 1))
-                If strItem = "server" Then
-                    txtFtpServer.Text = Mid(strLine, lngPosition + 1)
-                ElseIf strItem = "dir" Then
-                    txtFtpSoftDir.Text = Mid(strLine, lngPosition + 1)
-                ElseIf strItem = "user" Then
-                    txtFtpUser.Text = Mid(strLine, lngPosition + 1)
-                ElseIf strItem = "pwd" Then
-                    Try
-                        txtFtpPWD.Text = Decrypt(Mid(strLine, lngPosition + 1), "sdfxcvdg", "9tgcv8wf")
-                    Catch ex As Exception
-                    End Try
+                If lngPosition > 0 Then
+                    strItem = LCase(Microsoft.VisualBasic.Left(strLine, lngPosition - 1))
+                    If strItem = "server" Then
+                        txtFtpServer.Text = Mid(strLine, lngPosition + 1)
+                    ElseIf strItem = "dir" Then
+                        txtFtpSoftDir.Text = Mid(strLine, lngPosition + 1)
+                    ElseIf strItem = "user" Then
+                        txtFtpUser.Text = Mid(strLine, lngPosition + 1)
+                    ElseIf strItem = "pwd" Then
+                        Try
+                            txtFtpPWD.Text = Unprotect(Mid(strLine, lngPosition + 1))
+                        Catch ex As Exception
+                        End Try
 
+                    End If
                 End If
                 strLine = oIni.ReadLine
             End While
@@ -47,7 +49,7 @@ Public Class frmUpdateSet
         objWrite.WriteLine("Server=" & Trim((txtFtpServer.Text)))
         objWrite.WriteLine("Dir=" & txtFtpSoftDir.Text)
         objWrite.WriteLine("User=" & txtFtpUser.Text)
-        objWrite.WriteLine("Pwd=" & Encrypt(txtFtpPWD.Text, "sdfxcvdg", "9tgcv8wf"))
+        objWrite.WriteLine("Pwd=" & Protect(txtFtpPWD.Text))
 
         objWrite.Close()
         objWrite = Nothing

@@ -159,6 +159,11 @@ Public Class GanttChart
     End Sub
 
     Public Sub Clear()
+        ' The removed headers and blocks are disposed, and their tooltips dropped.
+        ToolTip1.RemoveAll()
+        For Each c As Control In Panel1.Controls.Cast(Of Control)().ToArray()
+            c.Dispose()
+        Next
         Panel1.Controls.Clear()
         Rows = 0
     End Sub

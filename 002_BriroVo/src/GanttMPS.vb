@@ -116,10 +116,10 @@ Public Class GanttMPS
         WorkCenter.BackColor = lblProject.BackColor
         WorkCenter.Width = lblProject.Width
         WorkCenter.Height = RowHeight
-        WorkCenter.Left = Me.AutoScrollPosition.X
-        ' Rows stack by count, and the scroll offset keeps new rows aligned when the panel is
-        ' scrolled.
-        WorkCenter.Top = m_WorkCenterCount * RowHeight + Me.AutoScrollPosition.Y
+        ' Rows stack by count in Panel1, which itself moves when the control is scrolled, so no
+        ' scroll offset is added here.
+        WorkCenter.Left = 0
+        WorkCenter.Top = m_WorkCenterCount * RowHeight
         WorkCenter.WorkCenterName = WorkCenterName
         WorkCenter.WorkCenterID = WorkCenterID
         WorkCenter.lblStartTime.Visible = False
@@ -187,6 +187,11 @@ Public Class GanttMPS
 
     '清除
     Public Sub Clear()
+        ' The removed rows and blocks are disposed, and their tooltips dropped.
+        ToolTip1.RemoveAll()
+        For Each c As Control In Panel1.Controls.Cast(Of Control)().ToArray()
+            c.Dispose()
+        Next
         Panel1.Controls.Clear()
         m_WorkCenterCount = 0
     End Sub

@@ -50,8 +50,8 @@ Public Class GraphBlock
     Private m_BlockColor, m_MouseInColor As Drawing.Color
     Private m_BlockType As BlockTypeEnum
     ''' <summary>
-    ''' Only Work sets a hover colour. Break, Holiday and Other hide lblHours, and nothing in this
-    ''' setter shows it again.
+    ''' Only Work sets a hover colour; the other types keep theirs while hovered. Break, Holiday and
+    ''' Other hide lblHours, and nothing in this setter shows it again.
     ''' </summary>
     Public Property BlockType() As BlockTypeEnum
         Get
@@ -165,10 +165,10 @@ Public Class GraphBlock
     End Sub
 
     ''' <summary>
-    ''' Blocks with a parent work centre keep their colour while hovered.
+    ''' Blocks with a parent work centre, or without a hover colour, keep their colour while hovered.
     ''' </summary>
     Private Sub Block_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter, lblBlockName.MouseEnter, lblHours.MouseEnter, lblMessage.MouseEnter, lblTimeDescript.MouseEnter
-        If m_ParentWorkCenterID = 0 Then
+        If m_ParentWorkCenterID = 0 AndAlso Not m_MouseInColor.IsEmpty Then
             Me.BackColor = m_MouseInColor
         End If
     End Sub

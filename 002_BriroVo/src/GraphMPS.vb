@@ -112,6 +112,9 @@ Public Class GraphMPS
         Me.SuspendLayout()
 
         ToolTip1.RemoveAll()
+        For Each c As Control In Me.Controls.Cast(Of Control)().ToArray()
+            c.Dispose()
+        Next
         Me.Controls.Clear()
 
         m_WorkCenterCount = 0

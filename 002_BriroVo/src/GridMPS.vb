@@ -43,6 +43,10 @@ Public Class GridMPS
             btnInsert.Enabled = Not value
             btnEdit.Enabled = Not value
             btnDelete.Enabled = Not value
+            ' Moving needs one work center, as in cmbWorkCenter_SelectedIndexChanged.
+            btnMoveDown.Enabled = cmbWorkCenter.SelectedIndex > 0 And Not value
+            btnMoveUp.Enabled = btnMoveDown.Enabled
+            Grid.AllowDragging = IIf(btnMoveDown.Enabled, C1.Win.C1FlexGrid.AllowDraggingEnum.Rows, C1.Win.C1FlexGrid.AllowDraggingEnum.None)
         End Set
     End Property
     Public Sub LoadData()
@@ -239,7 +243,7 @@ Public Class GridMPS
         WorkCenterID = cmbWorkCenter.ItemValue(cmbWorkCenter.SelectedIndex)
         LoadData()
         ' Index 0 is the all-centers entry. Move buttons and row dragging need one work center and
-        ' no read-only mode. They are updated only here, not in the ReadOnly setter.
+        ' no read-only mode; the ReadOnly setter updates them too.
         btnMoveDown.Enabled = cmbWorkCenter.SelectedIndex > 0 And Not m_ReadOnly
         btnMoveUp.Enabled = btnMoveDown.Enabled And Not m_ReadOnly
         If btnMoveDown.Enabled Then

@@ -21,7 +21,7 @@ Module ModMPS
     ''' <summary>
     ''' Finds the first shift-section end that a task running from StartDateTime to EndDateTime runs
     ''' past. It returns the default date (Year 1) when the task fits, when the work centre has no
-    ''' work class, or when no section ends at or after StartDateTime. Callers test Year &gt; 1 to
+    ''' work class, or when no section ends after StartDateTime. Callers test Year &gt; 1 to
     ''' decide whether to split. On a hit, NextOnWorkDateTime is set to when work resumes.
     ''' </summary>
     Public Function GetNewOffWorkTime(ByVal WorkCenterID As Integer, ByVal StartDateTime As Date, ByVal EndDateTime As Date, ByRef NextOnWorkDateTime As Date) As Date
@@ -44,7 +44,7 @@ Module ModMPS
                     OffWorkTime = OffWorkTime.AddDays(1)
                     StartDate = Format(OffWorkTime, "yyyy-MM-dd")
                 End If
-                If OffWorkTime >= StartDateTime Then
+                If OffWorkTime > StartDateTime Then
                     ' The task ends before this section closes, so it fits and the result stays
                     ' the default date.
                     If EndDateTime < OffWorkTime Then
@@ -385,7 +385,7 @@ Module ModMPS
                         & Format(MainStartTime, "yyyy-MM-dd HH:mm:ss") & "'"
                     Cnn.Execute(sSQL)
                     ' An off-work time later than EndTime does not fall inside the block, so it is
-                    ' passed as unset.
+                    ' passed as unset; the later blocks keep it until one of them reaches it.
                     StartTime = AppendTask(WorkCenterID, Type, Hours, StartTime, EndTime, IIf(OffWorkTime <= EndTime, OffWorkTime, Nothing), NextOnWorkDateTime, dtBreak, ExpandData)
                     For Each dr In dtMain.Rows
                         If OffWorkTime <= EndTime Then
@@ -396,7 +396,7 @@ Module ModMPS
                             EndTime = DateAdd(DateInterval.Second, dr("FHours") * 3600, StartTime)
                         End If
                         StartTime = AppendTask(WorkCenterID, dr("FType"), dr("FHours"), StartTime, EndTime _
-                            , OffWorkTime, NextOnWorkDateTime, dtBreak, SetExpandData(dr, ExpandData))
+                            , IIf(OffWorkTime <= EndTime, OffWorkTime, Nothing), NextOnWorkDateTime, dtBreak, SetExpandData(dr, ExpandData))
                     Next
                     dtMain.Dispose()
                     dtMain = Nothing
@@ -539,7 +539,7 @@ Module ModMPS
             If EasyFc.IsNull(dr1.Item("FWorkingProcedureID"), 0, "", False) > 0 Then
                 sSQL = "Select count(*) from WP_Hours Where FID=" & dr1.Item("FWorkingProcedureID") & " And FMaterielID=" & dr1.Item("FMaterielID") & " And FWorkCenterID>0"
                 If Cnn.GetSingleValue(sSQL) > 0 Then
-                    sSQL = "Select count(*) from WP_Hours Where FID=" & dr1.Item("FWorkingProcedureID") & " And FWorkCenterID=" & ToWorkCenterID
+                    sSQL = "Select count(*) from WP_Hours Where FID=" & dr1.Item("FWorkingProcedureID") & " And FMaterielID=" & dr1.Item("FMaterielID") & " And FWorkCenterID=" & ToWorkCenterID
                     If Cnn.GetSingleValue(sSQL) = 0 Then
                         MsgBox("指定物料的工序不能在目标工作中心，请查看工序的工艺设置！", MsgBoxStyle.Exclamation, "提示")
                         Return False
@@ -622,7 +622,7 @@ Module ModMPS
                 fm.WorkCenterID = WorkCenterID
                 fm.StartTime = StartTime
                 If fm.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    Return True
+                    SetStart = True
                 End If
                 fm.Dispose()
                 fm = Nothing
@@ -661,7 +661,7 @@ Module ModMPS
                 fm.WorkCenterID = WorkCenterID
                 fm.StartTime = StartTime
                 If fm.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    Return True
+                    SetFinished = True
                 End If
                 fm.Dispose()
                 fm = Nothing

@@ -44,28 +44,28 @@ Friend Class frmGantt
         sql = "Select b.FMaterielID,m.FName as FMaterielName from Bill_MPSPlan_Base a inner join Bill_MPSPlan_Detail b on a.FBillID=b.FBillID left outer join Base_Materiel m on b.FMaterielID=m.FID Where a.FCheck1=1 And b.FSaleOrderBillID=" & CLng(cmbSaleOrder.Value) & " Group by b.FMaterielID,m.FName"
         dt = ModMPS.Cnn.GetDataTable(sql)
         For Each dr In dt.Rows
-            rowIndex = GanttChart1.AddRowHeader(CInt(dr.Item("FMaterielID")), CStr(dr.Item("FMaterielName")))
+            rowIndex = GanttChart1.AddRowHeader(CInt(dr.Item("FMaterielID")), dr.Item("FMaterielName") & "")
             If GanttChart1.Zoom = ZoomEnum.Day Then
                 ' Dates are cut to yyyy-mm-dd (style 120) and made distinct, so each material gets
                 ' one row per start/end day pair; 2009-10-13 08:00 becomes 2009-10-13.
-                dtMO = ModMPS.Cnn.GetDataTable("Select distinct convert(varchar(10),FStartTime,120) as FStartTime,convert(varchar(10),FEndTime,120) as FEndTime from WorkCenter_MPS Where FSaleOrderBillID=" & CLng(cmbSaleOrder.Value) & " And FMaterielID=" & CLng(dr.Item("FMaterielID")))
+                dtMO = ModMPS.Cnn.GetDataTable("Select distinct convert(varchar(10),FStartTime,120) as FStartTime,convert(varchar(10),FEndTime,120) as FEndTime from WorkCenter_MPS Where FSaleOrderBillID=" & CLng(cmbSaleOrder.Value) & " And FMaterielID=" & CLng(dr.Item("FMaterielID")) & " Order by FStartTime,FEndTime")
+                ' lastTime starts as the default Date (year 1) for each material, so its first row
+                ' only records its start. The previous row's start day is drawn as a one-day block
+                ' when a row ending on a later day follows it, and the last row's after the loop.
+                lastTime = Nothing
                 For Each drMO In dtMO.Rows
-                    ' lastTime starts as the default Date (year 1), so the first row only records
-                    ' its start. A block is drawn from the previous row's start day when this
-                    ' row's end day is exactly one day after it.
                     If lastTime.Year > 1 Then
-                        If DateDiff(DateInterval.Day, lastTime, CDate(drMO.Item("FEndTime"))) = 1 Then
-                            GanttChart1.AddWorkBlock(rowIndex, lastTime, CDate(drMO.Item("FEndTime")), Nothing, Nothing)
+                        If DateDiff(DateInterval.Day, lastTime, CDate(drMO.Item("FEndTime"))) >= 1 Then
+                            GanttChart1.AddWorkBlock(rowIndex, lastTime, lastTime.AddDays(1), Nothing, Nothing)
                         End If
                     End If
-                    ' lastTime is declared once for the handler, so it carries over from the last
-                    ' row of the previous material.
                     lastTime = CDate(drMO.Item("FStartTime"))
                     ' EndDate only grows, ending at the latest end time among the blocks.
                     If drMO.Item("FEndTime") > GanttChart1.EndDate Then
                         GanttChart1.EndDate = CDate(drMO.Item("FEndTime"))
                     End If
                 Next
+                If lastTime.Year > 1 Then GanttChart1.AddWorkBlock(rowIndex, lastTime, lastTime.AddDays(1), Nothing, Nothing)
                 dtMO.Dispose()
                 dtMO = Nothing
             Else

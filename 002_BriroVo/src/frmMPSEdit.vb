@@ -59,7 +59,7 @@ Friend Class frmMPSEdit
                     Me.C1DateEdit2.Value = drTask.Item("FEndTime")
                 End If
                 Me.CheckEditableStartTime(CShort(drTask.Item("FType")), CInt(drTask.Item("FWorkCenterID")), CDate(drTask.Item("FStartTime")))
-                Me.txtComment.Text = CStr(drTask.Item("FComment"))
+                Me.txtComment.Text = CStr(EasyFc.IsNull(drTask.Item("FComment"), "", "", False))
                 Me.Old_Number = CDbl(EasyFc.IsNull(drTask.Item("FNumber"), 0, "", False))
                 ' Only holiday (4) and other (5) let the end time be typed; hours then follow from
                 ' it.
@@ -119,10 +119,9 @@ Friend Class frmMPSEdit
                 End If
             End If
         End If
-        ' Work types may start inside the prior free block but not before its start; the block is
+        ' Every type may start inside the prior free block but not before its start; the block is
         ' then cut short below.
-        If Me.rdoType.Value(True) <= 2 AndAlso _
-            Me.PriorFreeBlockStartTime.Year > 1 AndAlso Me.C1DateEdit1.Value < Me.PriorFreeBlockStartTime Then
+        If Me.PriorFreeBlockStartTime.Year > 1 AndAlso Me.C1DateEdit1.Value < Me.PriorFreeBlockStartTime Then
             MsgBox("起始时间不能小于前一个休息块的起始时间!", MsgBoxStyle.Exclamation) : Me.C1DateEdit1.Focus() : Exit Sub
         End If
         ' Applies to every type; zero hours fails here.
@@ -191,8 +190,8 @@ Friend Class frmMPSEdit
     End Sub
     ''' <summary>
     ''' Works out the end time as start plus hours, then finds the shift the task runs into.
-    ''' Sections of the centre's work class are taken in FCode order. The first section ending at or
-    ''' after the start decides: an end before that section's end fits and shows no shift end.
+    ''' Sections of the centre's work class are taken in FCode order. The first section ending after
+    ''' the start decides: an end before that section's end fits and shows no shift end.
     ''' Otherwise that section's end is shown as the shift end, and the next section's start becomes
     ''' NextOnWorkDateTime. Example: sections 08:00-12:00 and 13:00-17:00, start 10:00, 4 h give end
     ''' 14:00, shift end 12:00 and next on-work 13:00.
@@ -219,7 +218,7 @@ Friend Class frmMPSEdit
                     dOff = dOff.AddDays(1)
                     dDate = Format(dOff, "yyyy-MM-dd")
                 End If
-                If dOff >= Me.C1DateEdit1.Value Then
+                If dOff > Me.C1DateEdit1.Value Then
                     If dEnd < dOff Then
                         Exit For
                     Else

@@ -64,7 +64,7 @@ Friend Class frmSetOverTime
                 MsgBox("不允许没有工作时间！", MsgBoxStyle.Exclamation, "提示")
                 Exit Sub
             End If
-            If dtOffWorkTime.Value > MaxNewOffWorkTime Then
+            If dtOffWorkTime.Enabled AndAlso dtOffWorkTime.Value > MaxNewOffWorkTime Then
                 MsgBox("延后加班时间不能大于{" & MaxNewOffWorkTime & "}！", MsgBoxStyle.Exclamation, "提示")
                 dtOffWorkTime.Focus()
                 Exit Sub
@@ -91,12 +91,12 @@ Friend Class frmSetOverTime
             End If
 
             Dim aRow As DataRow = Cnn.GetSingleRow("Select * from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime='" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "'")
-            Dim dt As DataTable = Cnn.GetDataTable("Select * from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime>'" & StartTime & "' And IsNull(FParentWorkCenterID,0)=0 Order By FStartTime")
+            Dim dt As DataTable = Cnn.GetDataTable("Select * from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime>'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "' And IsNull(FParentWorkCenterID,0)=0 Order By FStartTime")
             Dim dtSkip As DataTable = Cnn.GetDataTable("Select FStartTime,FEndTime from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime>'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "' And FType=3 order by FStartTime")
             ' The later tasks and FType 3 rows must be read before this delete, because it removes
             ' every row from StartTime onward. The loop below then rebuilds them in start-time
             ' order.
-            Sql = "Delete from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime>='" & StartTime & "'"
+            Sql = "Delete from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime>='" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "'"
             Cnn.Execute(Sql)
 
             Dim Expands(6) As MPSExpandData
@@ -149,7 +149,7 @@ Friend Class frmSetOverTime
                 ' The first section still open at the new start decides things. If the projected
                 ' end reaches its off time, the off-time editor is shown. Otherwise the work fits
                 ' and the search stops.
-                If nextOff >= dtNewOnWorkTime.Value Then
+                If nextOff > dtNewOnWorkTime.Value Then
                     If dt >= nextOff Then
                         dtOffWorkTime.Value = nextOff
                         lblOffWorkTime.Visible = True

@@ -89,25 +89,27 @@ Module ModMain
                     strLine = srlocalIni.ReadLine
                     While Not strLine Is Nothing
                         iPos = InStr(strLine, "=")
-                        Select Case LCase(Left(strLine, iPos - 1))
-                            Case "updatemode"
-                                strClientMode = LCase(Trim(Mid(strLine, iPos + 1)))
-                            Case "ftpserver", "server"
-                                strLoginFtpServer = Mid(strLine, iPos + 1)
-                            Case "ftpdir"
-                                strLoginFtpDir = Mid(strLine, iPos + 1)
-                            Case "ftploginuser"
-                                strLoginFtpUser = Mid(strLine, iPos + 1)
-                            Case "ftploginpwd"
-                                Try
-                                    strLoginFtpPWD = Decrypt(Mid(strLine, iPos + 1), "KEY_HERE", "IV__HERE")
-                                Catch ex
-                                End Try
-                            Case "ftpfailurestart"
-                                bolLoginFtpFailureStart = IIf(Mid(strLine, iPos + 1) = "1", True, False)
-                            Case "startfilename"
-                                strLoginFtpStartName = Mid(strLine, iPos + 1)
-                        End Select
+                        If iPos > 0 Then
+                            Select Case LCase(Left(strLine, iPos - 1))
+                                Case "updatemode"
+                                    strClientMode = LCase(Trim(Mid(strLine, iPos + 1)))
+                                Case "ftpserver", "server"
+                                    strLoginFtpServer = Mid(strLine, iPos + 1)
+                                Case "ftpdir"
+                                    strLoginFtpDir = Mid(strLine, iPos + 1)
+                                Case "ftploginuser"
+                                    strLoginFtpUser = Mid(strLine, iPos + 1)
+                                Case "ftploginpwd"
+                                    Try
+                                        strLoginFtpPWD = Unprotect(Mid(strLine, iPos + 1))
+                                    Catch ex
+                                    End Try
+                                Case "ftpfailurestart"
+                                    bolLoginFtpFailureStart = IIf(Mid(strLine, iPos + 1) = "1", True, False)
+                                Case "startfilename"
+                                    strLoginFtpStartName = Mid(strLine, iPos + 1)
+                            End Select
+                        End If
                         strLine = srlocalIni.ReadLine
                     End While
 
@@ -133,8 +135,8 @@ Module ModMain
 
                 strLoginFtpServer = arg(1)
                 strLoginFtpUser = arg(2)
-                strLoginFtpPWD = arg(3)
-                strLoginFtpDir = arg(4)
+                strLoginFtpPWD = If(arg.Length > 3, arg(3), "")
+                strLoginFtpDir = If(arg.Length > 4, arg(4), "")
 
             End If
 
@@ -184,7 +186,7 @@ Module ModMain
                             swFtpStart.WriteLine("FtpServer=" & strLoginFtpServer)
                             swFtpStart.WriteLine("FtpDir=" & strLoginFtpDir)
                             swFtpStart.WriteLine("FtpLoginUser=" & strLoginFtpUser)
-                            swFtpStart.WriteLine("FtpLoginPwd=" & Encrypt(strLoginFtpPWD, "KEY_HERE", "IV__HERE"))
+                            swFtpStart.WriteLine("FtpLoginPwd=" & Protect(strLoginFtpPWD))
                             swFtpStart.WriteLine("FtpFailureStart=" & IIf(bolLoginFtpFailureStart, "1", "0"))
                             swFtpStart.WriteLine("StartFileName=" & strLoginFtpStartName)
                             swFtpStart.Close()
@@ -469,8 +471,29 @@ Module ModMain
                 End If
             Next
         Catch ex
+            Throw
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Encrypts the FTP password for Start.ini with the key that the system keeps for the current
+    ''' user, so that the program holds no key that opens it.
+    ''' </summary>
+    Public Function Protect(ByVal StrInput As String) As String
+        Return Convert.ToBase64String(ProtectedData.Protect(System.Text.Encoding.Default.GetBytes(StrInput), Nothing, DataProtectionScope.CurrentUser))
+    End Function
+
+    ''' <summary>
+    ''' Decrypts what Protect wrote; a password that an older Start.ini holds in the DES form is still
+    ''' read.
+    ''' </summary>
+    Public Function Unprotect(ByVal StrInput As String) As String
+        Try
+            Return System.Text.Encoding.Default.GetString(ProtectedData.Unprotect(Convert.FromBase64String(StrInput), Nothing, DataProtectionScope.CurrentUser))
+        Catch ex As CryptographicException
+            Return Decrypt(StrInput, "KEY_HERE", "IV__HERE")
+        End Try
+    End Function
 
     Public Function Encrypt(ByVal StrInput As String, ByVal rgbKey As String, ByVal rgbIV As String) _
     As String

@@ -35,6 +35,14 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub B2_TheDayViewMarksEachWorkDayInTheRowOfItsMaterial()
+        ' Material 1 on the second day and then the first (laid out in that order), material 2 on the third and fifth.
+        Lay(1, 0, 1, At(24 + 8), 1, 1, 2) : Lay(1, 0, 1, At(8), 1, 1, 2) : Lay(3, 0, 1, At(48 + 8), 2, 2, 10) : Lay(3, 0, 1, At(96 + 8), 2, 2, 10)
+        Dim log As String = RunPart("frmMain|call BriroVo.Tests.Jobs.OrderGanttDays|result Cancel")
+        Assert.Contains("=> 1:0+15 1:15+15 2:30+15 2:60+15 | True", log)
+    End Sub
+
+    <Fact>
     Public Sub B3_TheEditFormTakesTheHoursOfTheMostSpecificRow()
         Cnn.Execute("Insert into WP_Hours(FID,FWorkCenterID,FMaterielID,FHours) Values(1,0,1,1),(1,0,0,2)")
         Lay(1, 5, 2, At(8))
@@ -63,8 +71,16 @@ Public Class JobTests
         Lay(1, 0, 1, At(8), 1, 1, 2) : Lay(1, 0, 1, At(9), 2, 2, 3) : Lay(3, 0, 0.5, At(7))
         Dim log As String = RunPart("frmMain|call BriroVo.Tests.Jobs.GanttMoves|result Cancel", "frmMPSEdit|call BriroVo.Tests.Jobs.Repair")
         Assert.Contains("指定物料的工序不能在目标工作中心，请查看工序的工艺设置！", log)
-        Assert.Contains("=> 0:8-9 / 0:7-7.5 0:7.5-8.5", log)
+        Assert.Contains("=> 0:8-9 / 0:7-7.5 0:7.5-8.5 / True / 0 at -200", log)
         Assert.Equal("1:7-7.5 0:7.5-8 0:8-9", Rows(3))
+    End Sub
+
+    <Fact>
+    Public Sub B5_AnEntryInsertedAfterABreakMayNotStartBeforeTheBreak()
+        Lay(1, 0, 4, At(8)) : Lay(1, 0, 1, At(13))
+        Dim log As String = RunPart("frmMain|call BriroVo.Tests.Jobs.InsertAfterBreak|result Cancel", "frmMPSEdit|call BriroVo.Tests.Jobs.EarlyHoliday")
+        Assert.Contains("起始时间不能小于前一个休息块的起始时间!", log)
+        Assert.Equal("0:8-12 3c:12-13 0:13-14", Rows(1))
     End Sub
 
     <Fact>
@@ -72,8 +88,8 @@ Public Class JobTests
         Cnn.Execute("Update Bill_MPSPlan_Detail set FPlanNumber=10 Where FOrder=1")
         Lay(1, 0, 2, At(8), 1, 1, 4) : Lay(1, 0, 4, At(10), 1, 1, 6)
         Dim log As String = RunPart("frmMain|call BriroVo.Tests.Jobs.GraphEdits|result Cancel", "frmMPSEdit|call BriroVo.Tests.Jobs.MoreHours",
-            "frmSetOverTime|call BriroVo.Tests.Jobs.Overtime", Yes(1))
-        Assert.Contains("=> 0:8-11 0:11-12 3c:12-13 0c:13-16 / 0:8-11 0:11-12 3c:12-12.5 0c:12.5-15.5", log)
+            "frmSetOverTime|call BriroVo.Tests.Jobs.Overtime", "frmSetOverTime|call BriroVo.Tests.Jobs.LaterOvertime", Yes(1))
+        Assert.Contains("=> 0:8-11 0:11-12 3c:12-13 0c:13-16 / True / 0:8-11 0:11-12 3c:12-12.5 0c:12.5-15.5 / 0:8-11 0:11-12 3c:12-15 0c:15-17 3c:17-32 0c:32-33", log)
         Assert.Equal("0:8-11", Rows(1))
         Assert.Equal("4 11", PlanLine(1))
     End Sub

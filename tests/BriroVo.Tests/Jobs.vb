@@ -53,6 +53,20 @@ Public Class Jobs
         f.Close()
         Return result
     End Function
+    ' B2: the same in the day view: each block as "row:left+width" from the row headers, and whether the labels of
+    ' the view before are disposed.
+    Public Shared Function OrderGanttDays(ByVal form As Form) As String
+        Menu(form.MainMenuStrip.Items, "甘特图")
+        Dim f As Form = Application.OpenForms.Cast(Of Form)().First(Function(x) x.Name = "frmGantt")
+        CType(Named(f, "cmbSaleOrder"), Easy.Win.Input.InputBase).Value(True) = 1
+        Dim chart As GanttChart = Named(f, "GanttChart1")
+        Dim before As Label = All(chart).OfType(Of Label)().First(Function(l) l.Tag IsNot Nothing)
+        Mouse(Named(chart, "GanttRuler1"), "MouseUp", 5, 5, MouseButtons.Right)
+        ClickMenu(chart, "按日查看(&D)")
+        Dim result As String = String.Join(" ", All(chart).OfType(Of Label)().Where(Function(l) l.BackColor = Color.Blue).Select(Function(l) l.Top \ chart.RowHeight + 1 & ":" & l.Left - chart.RowHeaderWidth & "+" & l.Width))
+        f.Close()
+        Return result & " | " & before.IsDisposed
+    End Function
 
     ' B3: 添加 on the grid board; frmMPSEdit is answered by FillTask.
     Public Shared Function GridAdd(ByVal form As Form) As String
@@ -93,12 +107,17 @@ Public Class Jobs
         Dim gantt As GanttMPS = All(form).OfType(Of GanttMPS)().First()
         Dim centres As List(Of WorkCenter) = All(gantt).OfType(Of WorkCenter)().ToList()
         Dim dy As Integer = centres.First(Function(r) r.WorkCenterID = 3).Top - centres.First(Function(r) r.WorkCenterID = 1).Top
-        Drag(Block(Of GanttBlock)(gantt, 1, At(8)), dy)
+        Dim first As GanttBlock = Block(Of GanttBlock)(gantt, 1, At(8))
+        Drag(first, dy)
         Drag(Block(Of GanttBlock)(gantt, 1, At(9)), dy)
-        Dim result As String = Rows(1) & " / " & Rows(3)
+        Dim result As String = Rows(1) & " / " & Rows(3) & " / " & first.IsDisposed
         Mouse(Block(Of GanttBlock)(gantt, 3, At(7)), "MouseUp", 5, 5, MouseButtons.Right)
         ClickMenu(gantt, "插入块到前面")
-        Return result
+        ' A narrower window scrolled right, then 刷新显示: the row headers stay where the rows begin.
+        form.Width = 600 : gantt.AutoScrollPosition = New Point(200, 0)
+        Mouse(Named(gantt, "GanttRuler1"), "MouseUp", 5, 5, MouseButtons.Right)
+        ClickMenu(gantt, "刷新显示(&R)")
+        Return result & " / " & All(gantt).OfType(Of WorkCenter)().First().Left & " at " & gantt.AutoScrollPosition.X
     End Function
     Public Shared Function Repair(ByVal form As Form) As String
         CType(Named(form, "rdoType"), Easy.Win.Input.InputBase).Value(True) = 1
@@ -106,13 +125,32 @@ Public Class Jobs
         CType(Named(form, "btnOK"), Button).PerformClick()
         Return ""
     End Function
+    ' B5: 插入块到前面 on the block that follows a break; frmMPSEdit is answered by EarlyHoliday.
+    Public Shared Function InsertAfterBreak(ByVal form As Form) As String
+        Dim gantt As GanttMPS = All(form).OfType(Of GanttMPS)().First()
+        Mouse(Block(Of GanttBlock)(gantt, 1, At(13)), "MouseUp", 5, 5, MouseButtons.Right)
+        ClickMenu(gantt, "插入块到前面")
+        Return ""
+    End Function
+    ' A holiday from 11 to 12, before the start of the break (12-13) that it follows; given up when refused.
+    Public Shared Function EarlyHoliday(ByVal form As Form) As String
+        CType(Named(form, "rdoType"), Easy.Win.Input.InputBase).Value(True) = 4
+        CType(Named(form, "C1DateEdit1"), C1.Win.C1Input.C1DateEdit).Value = At(11)
+        CType(Named(form, "C1DateEdit2"), C1.Win.C1Input.C1DateEdit).Value = At(12)
+        CType(Named(form, "btnOK"), Button).PerformClick()
+        If form.DialogResult = DialogResult.None Then CType(Named(form, "btnCancel"), Button).PerformClick()
+        Return ""
+    End Function
 
-    ' B6: on the graph board, edit the first block's hours, give a segment overtime, delete the second block.
+    ' B6: on the graph board, edit the first block's hours, give a segment overtime twice, delete the second block.
     Public Shared Function GraphEdits(ByVal form As Form) As String
         Dim graph As GraphMPS = All(form).OfType(Of GraphMPS)().First()
-        GetType(Control).GetMethod("OnDoubleClick", Hidden).Invoke(Block(Of GraphBlock)(graph, 1, At(8)), {EventArgs.Empty})
-        Dim result As String = Rows(1)
+        Dim edited As GraphBlock = Block(Of GraphBlock)(graph, 1, At(8))
+        GetType(Control).GetMethod("OnDoubleClick", Hidden).Invoke(edited, {EventArgs.Empty})
+        Dim result As String = Rows(1) & " / " & edited.IsDisposed
         GetType(Control).GetMethod("OnDoubleClick", Hidden).Invoke(Block(Of GraphBlock)(graph, 1, At(13)), {EventArgs.Empty})
+        result &= " / " & Rows(1)
+        GetType(Control).GetMethod("OnDoubleClick", Hidden).Invoke(Block(Of GraphBlock)(graph, 1, At(12.5)), {EventArgs.Empty})
         result &= " / " & Rows(1)
         Mouse(Block(Of GraphBlock)(graph, 1, At(11)), "MouseUp", 5, 5, MouseButtons.Right)
         ClickMenu(graph, "删除块")
@@ -125,6 +163,12 @@ Public Class Jobs
     End Function
     Public Shared Function Overtime(ByVal form As Form) As String
         CType(Named(form, "dtNewOnWorkTime"), C1.Win.C1Input.C1DateEdit).Value = At(12.5)
+        CType(Named(form, "btnOK"), Button).PerformClick()
+        Return ""
+    End Function
+    ' The last segment put later, so that it runs past the end of the shift.
+    Public Shared Function LaterOvertime(ByVal form As Form) As String
+        CType(Named(form, "dtNewOnWorkTime"), C1.Win.C1Input.C1DateEdit).Value = At(15)
         CType(Named(form, "btnOK"), Button).PerformClick()
         Return ""
     End Function

@@ -15,6 +15,7 @@ Public Class SchedulingRulesTests
         Assert.Equal(At(24 + 8), nextOn)
         Assert.Equal(At(24 + 6), ModMPS.GetNewOffWorkTime(2, At(23), At(24 + 8), nextOn)) ' a section over midnight
         Assert.Equal(At(24 + 7), nextOn)
+        Assert.Equal(1, ModMPS.GetNewOffWorkTime(1, At(12), At(14), nextOn).Year)   ' from the end of a section: not split there
     End Sub
 
     <Fact>
@@ -38,6 +39,10 @@ Public Class SchedulingRulesTests
         ' More hours on the first block: the later one follows it, split at the same break.
         ModMPS.UpdateTask(1, At(8), 0, 3, At(8), At(11), Nothing, Nothing, Data(0, 0, 0))
         Assert.Equal("0:8-11 0:11-12 3c:12-13 0c:13-15", Rows(1))
+        ' An off-work time set past the block's end: the later blocks run on to it, and the one that reaches it is split there.
+        Lay(3, 0, 3, At(13)) : Lay(3, 0, 0.5, At(16)) : Lay(3, 0, 1, At(16.5))
+        ModMPS.UpdateTask(3, At(13), 0, 5, At(13), At(18), At(19), At(32), Data(0, 0, 0))
+        Assert.Equal("0:13-18 0:18-18.5 0:18.5-19 3c:19-32 0c:32-32.5", Rows(3))
     End Sub
 
     <Fact>

@@ -1,6 +1,8 @@
 ' U1 and U2: EasyUpgrade.exe run as a user would.
 Public Class EasyUpgradeTests
     Private Const SetServer As String = "frmUpdate" & vbTab & "click btnUpdateSvrSet" & vbTab & "result Cancel" & vbLf
+    ' 秘密pw as Upgrade.ini held it before: single DES with the key and IV that the program carries.
+    Private Const OldPwd As String = "zMSp592xKcHPbCxCoGzuUQ=="
 
     <Fact>
     Public Sub U1_SavesTheServerSettingsWithThePasswordEncrypted()
@@ -11,11 +13,16 @@ Public Class EasyUpgradeTests
         Assert.Equal({"Server=ftp.local:21", "Dir=soft", "User=tester"}, ini.Take(3).ToArray())
         Assert.StartsWith("Pwd=", ini(3))
         Assert.DoesNotContain("秘密pw", ini(3))
+        Assert.NotEqual("Pwd=" & OldPwd, ini(3))
 
         ' Opened again, the form reads the same settings back, the password decrypted.
         log = Run(dir, "EasyUpgrade.exe", SetServer)
         Assert.Contains("[txtFtpServer=ftp.local:21]", log)
         Assert.Contains("[txtFtpPWD=秘密pw]", log)
+
+        ' An Upgrade.ini saved in the old form is still read.
+        File.WriteAllLines(Path.Combine(dir, "Upgrade.ini"), {"Server=ftp.local:21", "Pwd=" & OldPwd})
+        Assert.Contains("[txtFtpPWD=秘密pw]", Run(dir, "EasyUpgrade.exe", SetServer))
     End Sub
 
     <Fact>
@@ -29,13 +36,13 @@ Public Class EasyUpgradeTests
 
     <Fact>
     Public Sub U2_StartsStartExeWithTheSavedServerAndPassword()
-        Using server As New FtpServer("tester", "秘密pw")
+        Using server As New FtpServer("tester", "秘密 pw")
             Directory.CreateDirectory(Path.Combine(server.Root, "soft"))
             Dim dir As String = NewFolder("EasyUpgrade.exe", "Start.exe")
             File.WriteAllText(Path.Combine(dir, "Start.ini"), "StartFileName=true" & vbCrLf)
             Run(dir, "EasyUpgrade.exe", SetServer &
-                "frmUpdateSet" & vbTab & "set txtFtpServer=" & server.Address & vbTab & "set txtFtpSoftDir=soft" & vbTab & "set txtFtpUser=tester" & vbTab & "set txtFtpPWD=秘密pw" & vbTab & "click btnOK")
-            ' Start.exe, started in server mode, logs in with the decrypted password and reads the folder:
+                "frmUpdateSet" & vbTab & "set txtFtpServer=" & server.Address & vbTab & "set txtFtpSoftDir=soft" & vbTab & "set txtFtpUser=tester" & vbTab & "set txtFtpPWD=秘密 pw" & vbTab & "click btnOK")
+            ' Start.exe, started in server mode, logs in with the decrypted password (one argument, space and all) and reads the folder:
             ' the folder has no Update.ini yet, so it ends quietly with an empty UpdateTemp.
             Dim log As String = Run(dir, "EasyUpgrade.exe", "frmUpdate" & vbTab & "click btnUpdateOnline" & vbTab & "result Cancel")
             Assert.DoesNotContain("MessageBoxForm", log)

@@ -105,6 +105,7 @@ Public Class StartTests
             Dim ini As String = File.ReadAllText(Path.Combine(dir, "Start.ini"))
             Assert.Contains("FtpServer=" & server.Address, ini)
             Assert.DoesNotContain("秘密pw", ini)
+            Assert.DoesNotContain("FtpLoginPwd=uQ0leXIJm9pCiADf9ft67A==", ini)   ' the single-DES form with the key that Start carries
             Assert.True(Started(dir))
 
             ' The saved, encrypted password is read back and logs in.
@@ -196,11 +197,12 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub S6_AMissingOrInvalidStartIniIsReported()
+    Public Sub S6_AMissingStartIniIsReportedAndLinesThatAreNoSettingsAreSkipped()
         Dim dir As String = NewStart(Nothing)
         Assert.Contains("缺少配置文件Start.ini！", Run(dir, "Start.exe", ""))
-        File.WriteAllText(Path.Combine(dir, "Start.ini"), "not a setting")
-        Assert.Contains("配置文件Start.ini无效！", Run(dir, "Start.exe", ""))
         Assert.False(Started(dir))
+        dir = NewStart("[Start]" & vbCrLf & vbCrLf & "UpdateMode=local")
+        Assert.DoesNotContain("配置文件Start.ini无效！", Run(dir, "Start.exe", ""))
+        Assert.True(Started(dir))
     End Sub
 End Class
