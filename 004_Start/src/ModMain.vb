@@ -15,10 +15,10 @@ Module ModMain
     <STAThread()>
     Public Sub Main(ByVal arg() As String)
         Dim strCurrentVersion As String
-        Const strServerIni As String = "Version.ini"
+        Const strVersionIni As String = "Version.ini"
         Const strClientIni As String = "Start.ini"
-        Dim strIniName As String
-        Dim cmdIni As FileInfo
+        Dim strFileName As String
+        Dim fiFile As FileInfo
         Dim strClientMode As String
         Dim strLoginFtpServer As String
         Dim strLoginFtpDir As String
@@ -28,12 +28,11 @@ Module ModMain
         Dim strLoginFtpStartName As String
 
         Dim strServerVersion As String
-        Dim strServerUpdateFailureStart As Boolean
+        Dim bolServerUpdateFailureStart As Boolean
 
         Dim strUpdateFilePath As String
         Dim strLine As String
         Dim iPos As Integer
-        Dim ex As Exception
         Dim fs As FtpSupport.FtpStream
         Dim rc As Integer
         Dim strServerIniContent As String
@@ -41,51 +40,41 @@ Module ModMain
         Dim j As Integer
         Dim pos As Integer
         Dim frmSplash As frmSplash
-        Dim ex1 As Exception
         Dim ftp As FtpSupport.FtpConnection
         Dim frmLogin As frmFTPLogin
         Dim swFtpStart As StreamWriter
-        Dim ex2 As Exception
-        Dim ex3 As Exception
-        Dim ex4 As Exception
-        Dim strServerAppName As String
-        Dim ex5 As Exception
+        Dim strVersionLine As String
         Dim frmProgress As frmProgress
         Dim frmUpdate As frmUpdate
         Dim swServerVersion As StreamWriter
         Dim swFtpUpdate As StreamWriter
         Dim i As Integer
         Dim dirCurrent As DirectoryInfo
-        Dim ex6 As Exception
-        Dim ex7 As Exception
-        Dim ex8 As Exception
         Dim dirTemp As DirectoryInfo
         Dim intfilecount As Integer
         Dim finfArray() As FileInfo
-        Dim dirShiInfo As DirectoryInfo
-        Dim ex9 As Exception
-        Dim ex10 As Exception
+        Dim dirTarget As DirectoryInfo
 
 
         strClientMode = "remote"
 
         If arg.Length = 1 AndAlso arg(0) = "Delete" Then
-            strIniName = Application.StartupPath & "\" & strServerIni
-            cmdIni = New FileInfo(strIniName)
+            strFileName = Application.StartupPath & "\" & strVersionIni
+            fiFile = New FileInfo(strFileName)
 
-            If cmdIni.Exists Then
-                cmdIni.Delete()
+            If fiFile.Exists Then
+                fiFile.Delete()
             End If
 
-            cmdIni = Nothing
+            fiFile = Nothing
         Else
-            strIniName = Application.StartupPath & "\" & strClientIni
-            cmdIni = New FileInfo(strIniName)
+            strFileName = Application.StartupPath & "\" & strClientIni
+            fiFile = New FileInfo(strFileName)
 
-            If cmdIni.Exists Then
+            If fiFile.Exists Then
                 Try
-                    cmdIni.Attributes = FileAttributes.Normal
-                    Dim srlocalIni As New StreamReader(strIniName, System.Text.Encoding.Default)
+                    fiFile.Attributes = FileAttributes.Normal
+                    Dim srlocalIni As New StreamReader(strFileName, System.Text.Encoding.Default)
                     strLine = srlocalIni.ReadLine
                     While Not strLine Is Nothing
                         iPos = InStr(strLine, "=")
@@ -102,10 +91,10 @@ Module ModMain
                                 Case "ftploginpwd"
                                     Try
                                         strLoginFtpPWD = Unprotect(Mid(strLine, iPos + 1))
-                                    Catch ex
+                                    Catch
                                     End Try
                                 Case "ftpfailurestart"
-                                    bolLoginFtpFailureStart = IIf(Mid(strLine, iPos + 1) = "1", True, False)
+                                    bolLoginFtpFailureStart = (Mid(strLine, iPos + 1) = "1")
                                 Case "startfilename"
                                     strLoginFtpStartName = Mid(strLine, iPos + 1)
                             End Select
@@ -115,7 +104,7 @@ Module ModMain
 
                     srlocalIni.Close()
                     srlocalIni = Nothing
-                Catch ex1
+                Catch
                     MsgBox("配置文件Start.ini无效！", MsgBoxStyle.Exclamation, "提示")
                     Exit Sub
                 End Try
@@ -123,7 +112,7 @@ Module ModMain
                 MsgBox("缺少配置文件Start.ini！", MsgBoxStyle.Exclamation, "提示")
                 Exit Sub
             End If
-            cmdIni = Nothing
+            fiFile = Nothing
 
             strUpdateFilePath = Application.StartupPath()
 
@@ -140,16 +129,16 @@ Module ModMain
 
             End If
 
-            strIniName = strUpdateFilePath & "\" & strServerIni
-            cmdIni = New FileInfo(strIniName)
-            If cmdIni.Exists Then
-                cmdIni.Attributes = FileAttributes.Normal
-                Dim srServerIni As New StreamReader(strIniName, System.Text.Encoding.Default)
+            strFileName = strUpdateFilePath & "\" & strVersionIni
+            fiFile = New FileInfo(strFileName)
+            If fiFile.Exists Then
+                fiFile.Attributes = FileAttributes.Normal
+                Dim srServerIni As New StreamReader(strFileName, System.Text.Encoding.Default)
                 strCurrentVersion = srServerIni.ReadLine
                 srServerIni.Close()
                 srServerIni = Nothing
             End If
-            cmdIni = Nothing
+            fiFile = Nothing
 
             If strClientMode = "remote" Or (arg.Length > 0 AndAlso arg(0) = "Server") Then
                 Try
@@ -164,7 +153,7 @@ Module ModMain
                     Else
                         ftp = New FtpSupport.FtpConnection(strLoginFtpServer, strLoginFtpUser, strLoginFtpPWD)
                     End If
-                Catch ex1
+                Catch
                     If arg.Length > 0 AndAlso arg(0) = "Server" Then
                         MsgBox("无法连接远程升级服务器，请正确配置远程升级服务器或者从开发商网站下载最新补丁，谢谢！", MsgBoxStyle.Information, "提示")
                         Exit Sub
@@ -191,12 +180,12 @@ Module ModMain
                             swFtpStart.WriteLine("StartFileName=" & strLoginFtpStartName)
                             swFtpStart.Close()
                             swFtpStart = Nothing
-                        Catch ex2
+                        Catch
                             MsgBox("指定的服务器资源不存在或无法访问，这将导致无法检测最新的应用程序版本，请检查服务器设置或网络！", MsgBoxStyle.Information, "提示")
                             If bolLoginFtpFailureStart Then
                                 Try
                                     Shell(strLoginFtpStartName, AppWinStyle.NormalFocus)
-                                Catch ex3
+                                Catch
                                     MsgBox("未找到文件：" & strLoginFtpStartName & "。", MsgBoxStyle.Exclamation, "提示")
                                 End Try
                             End If
@@ -206,7 +195,7 @@ Module ModMain
                         If bolLoginFtpFailureStart Then
                             Try
                                 Shell(strLoginFtpStartName, AppWinStyle.NormalFocus)
-                            Catch ex4
+                            Catch
                                 MsgBox("未找到文件：" & strLoginFtpStartName & "。", MsgBoxStyle.Exclamation, "提示")
                             End Try
                         End If
@@ -217,7 +206,7 @@ Module ModMain
                 If strLoginFtpDir <> "" Then
                     Try
                         ftp.SetCurrentDirectory(strLoginFtpDir)
-                    Catch ex5
+                    Catch
                         If arg.Length > 0 AndAlso arg(0) = "Server" Then
                             Exit Sub
                         Else
@@ -225,7 +214,7 @@ Module ModMain
                             If bolLoginFtpFailureStart Then
                                 Try
                                     Shell(strLoginFtpStartName, AppWinStyle.NormalFocus)
-                                Catch ex6
+                                Catch
                                     MsgBox("未找到文件：" & strLoginFtpStartName & "。", MsgBoxStyle.Exclamation, "提示")
                                 End Try
                             End If
@@ -260,15 +249,15 @@ Module ModMain
                                         Do Until Right(arrLine(j), 1) <> vbCr
                                             arrLine(j) = Left(arrLine(j), Len(arrLine(j)) - 1)
                                         Loop
-                                        strServerUpdateFailureStart = IIf(Mid(arrLine(j), pos + 1) = "1", True, False)
+                                        bolServerUpdateFailureStart = (Mid(arrLine(j), pos + 1) = "1")
 
                                 End Select
                             End If
 
                         Next
 
-                    Catch ex7
-                        MsgBox("读取服务器配置文件时出错，信息：" & ex7.Message, MsgBoxStyle.Exclamation, "升级失败")
+                    Catch ex As Exception
+                        MsgBox("读取服务器配置文件时出错，信息：" & ex.Message, MsgBoxStyle.Exclamation, "升级失败")
                         Exit Sub
                     End Try
 
@@ -302,18 +291,18 @@ Module ModMain
                                         dirCurrent = Nothing
                                     End If
 
-                                    strIniName = strUpdateFilePath & IIf(ServerUpdateFiles(i).Path = "/", "", ServerUpdateFiles(i).Path) & "\" & ServerUpdateFiles(i).FileName
+                                    strFileName = strUpdateFilePath & IIf(ServerUpdateFiles(i).Path = "/", "", ServerUpdateFiles(i).Path) & "\" & ServerUpdateFiles(i).FileName
 
-                                    cmdIni = New FileInfo(strIniName)
+                                    fiFile = New FileInfo(strFileName)
 
-                                    If Not cmdIni.Exists OrElse Format(cmdIni.LastWriteTime, "yyyy-MM-dd HH:mm") <> Format(ServerUpdateFiles(i).LastWriteTime, "yyyy-MM-dd HH:mm") Then
+                                    If Not fiFile.Exists OrElse Format(fiFile.LastWriteTime, "yyyy-MM-dd HH:mm") <> Format(ServerUpdateFiles(i).LastWriteTime, "yyyy-MM-dd HH:mm") Then
                                         frmProgress.lblCopyMsg.Text = "正在下载" & IIf(ServerUpdateFiles(i).Path = "/", "", ServerUpdateFiles(i).Path & "/") & ServerUpdateFiles(i).FileName & "..."
                                         frmProgress.Refresh()
-                                        ftp.GetFile("/" & strLoginFtpDir & ServerUpdateFiles(i).Path & "/" & ServerUpdateFiles(i).FileName, strIniName, False, FileAttributes.Normal, FtpSupport.FtpTransferType.Binary)
-                                        cmdIni.LastWriteTime = ServerUpdateFiles(i).LastWriteTime
+                                        ftp.GetFile("/" & strLoginFtpDir & ServerUpdateFiles(i).Path & "/" & ServerUpdateFiles(i).FileName, strFileName, False, FileAttributes.Normal, FtpSupport.FtpTransferType.Binary)
+                                        fiFile.LastWriteTime = ServerUpdateFiles(i).LastWriteTime
                                     End If
 
-                                    cmdIni = Nothing
+                                    fiFile = Nothing
 
                                     frmProgress.ProgressBar1.Value = frmProgress.ProgressBar1.Value + 1
 
@@ -321,7 +310,7 @@ Module ModMain
                                 frmProgress.Dispose()
                             End If
 
-                            swServerVersion = New StreamWriter(strUpdateFilePath & "\" & strServerIni, False, System.Text.Encoding.Default)
+                            swServerVersion = New StreamWriter(strUpdateFilePath & "\" & strVersionIni, False, System.Text.Encoding.Default)
                             swServerVersion.WriteLine(strServerVersion)
                             swServerVersion.Close()
                             swServerVersion = Nothing
@@ -337,10 +326,10 @@ Module ModMain
                                 MsgBox("升级成功，欢迎您使用最新的应用程序，点击【确定】后将启动最新的应用程序！", MsgBoxStyle.Information, "升级成功")
                             End If
 
-                        Catch ex8
+                        Catch ex As Exception
                             frmProgress.Dispose()
-                            MsgBox("应用程序升级失败！请查看您是否正在使用本应用程序，若是，则请将其关闭后重试！错误信息：" & ex8.Message, MsgBoxStyle.Exclamation, "升级失败")
-                            If strServerUpdateFailureStart Then
+                            MsgBox("应用程序升级失败！请查看您是否正在使用本应用程序，若是，则请将其关闭后重试！错误信息：" & ex.Message, MsgBoxStyle.Exclamation, "升级失败")
+                            If bolServerUpdateFailureStart Then
                                 If arg.Length > 0 AndAlso arg(0) = "Server" Then Exit Sub
                             Else
                                 Exit Sub
@@ -361,26 +350,26 @@ Module ModMain
                     End If
                 End If
             Else
-                strIniName = Application.StartupPath() & "\UpdateTemp\Update.ini"
-                cmdIni = New FileInfo(strIniName)
-                If cmdIni.Exists Then
-                    cmdIni.Attributes = FileAttributes.Normal
-                    Dim srvserverIni As New StreamReader(strIniName, System.Text.Encoding.Default)
-                    strServerAppName = srvserverIni.ReadLine
-                    iPos = InStr(strServerAppName, "=")
+                strFileName = Application.StartupPath() & "\UpdateTemp\Update.ini"
+                fiFile = New FileInfo(strFileName)
+                If fiFile.Exists Then
+                    fiFile.Attributes = FileAttributes.Normal
+                    Dim srUpdateIni As New StreamReader(strFileName, System.Text.Encoding.Default)
+                    strVersionLine = srUpdateIni.ReadLine
+                    iPos = InStr(strVersionLine, "=")
                     If iPos > 0 Then
-                        Select Case LCase(Left(strServerAppName, iPos - 1))
+                        Select Case LCase(Left(strVersionLine, iPos - 1))
                             Case "version"
-                                strServerVersion = Mid(strServerAppName, iPos + 1)
+                                strServerVersion = Mid(strVersionLine, iPos + 1)
                         End Select
                     End If
-                    srvserverIni.Close()
-                    srvserverIni = Nothing
+                    srUpdateIni.Close()
+                    srUpdateIni = Nothing
                 Else
                     strServerVersion = strCurrentVersion
                 End If
 
-                cmdIni = Nothing
+                fiFile = Nothing
 
                 If strCurrentVersion < strServerVersion Then
                     frmProgress = New frmProgress
@@ -400,36 +389,36 @@ Module ModMain
                                     Directory.CreateDirectory(Application.StartupPath() & Mid(finfArray(intfilecount).DirectoryName, Len(Application.StartupPath() & "UpdateTemp\") + 1))
                                 End If
                                 If Right(finfArray(intfilecount).DirectoryName, 1) = "\" Then
-                                    dirShiInfo = New DirectoryInfo(Application.StartupPath() & Mid(finfArray(intfilecount).FullName, Len(Application.StartupPath() & "UpdateTemp\") + 1))
-                                    If Not dirShiInfo.Exists Then
-                                        dirShiInfo.Create()
+                                    dirTarget = New DirectoryInfo(Application.StartupPath() & Mid(finfArray(intfilecount).FullName, Len(Application.StartupPath() & "UpdateTemp\") + 1))
+                                    If Not dirTarget.Exists Then
+                                        dirTarget.Create()
                                     End If
-                                    dirShiInfo = Nothing
+                                    dirTarget = Nothing
                                 End If
-                                strIniName = Application.StartupPath() & Mid(finfArray(intfilecount).FullName, Len(Application.StartupPath() & "UpdateTemp\") + 1)
+                                strFileName = Application.StartupPath() & Mid(finfArray(intfilecount).FullName, Len(Application.StartupPath() & "UpdateTemp\") + 1)
 
-                                cmdIni = New FileInfo(strIniName)
+                                fiFile = New FileInfo(strFileName)
 
-                                If Not cmdIni.Exists OrElse cmdIni.LastWriteTime <> finfArray(intfilecount).LastWriteTime Then
-                                    frmProgress.lblCopyMsg.Text = "正在更新" & strIniName & "..."
+                                If Not fiFile.Exists OrElse fiFile.LastWriteTime <> finfArray(intfilecount).LastWriteTime Then
+                                    frmProgress.lblCopyMsg.Text = "正在更新" & strFileName & "..."
                                     frmProgress.Refresh()
-                                    finfArray(intfilecount).CopyTo(strIniName, True)
-                                    cmdIni.LastWriteTime = finfArray(intfilecount).LastWriteTime
+                                    finfArray(intfilecount).CopyTo(strFileName, True)
+                                    fiFile.LastWriteTime = finfArray(intfilecount).LastWriteTime
                                 End If
 
-                                cmdIni = Nothing
+                                fiFile = Nothing
                             End If
 
                             frmProgress.ProgressBar1.Value = frmProgress.ProgressBar1.Value + 1
 
                         Next
 
-                    Catch ex9
+                    Catch ex As Exception
                         frmProgress.Dispose()
-                        MsgBox("应用程序升级失败！请查看您是否正在使用本应用程序，若是，则请将其关闭后重试！错误信息：" & ex9.Message, MsgBoxStyle.Exclamation, "升级失败")
-                        If Not strServerUpdateFailureStart Then Exit Sub
+                        MsgBox("应用程序升级失败！请查看您是否正在使用本应用程序，若是，则请将其关闭后重试！错误信息：" & ex.Message, MsgBoxStyle.Exclamation, "升级失败")
+                        If Not bolServerUpdateFailureStart Then Exit Sub
                     End Try
-                    Dim swClientVersion As New StreamWriter(Application.StartupPath() & "\" & strServerIni, False, System.Text.Encoding.Default)
+                    Dim swClientVersion As New StreamWriter(Application.StartupPath() & "\" & strVersionIni, False, System.Text.Encoding.Default)
                     swClientVersion.WriteLine(strServerVersion)
                     swClientVersion.Close()
                     swClientVersion = Nothing
@@ -439,7 +428,7 @@ Module ModMain
 
             Try
                 Shell(strLoginFtpStartName, AppWinStyle.NormalFocus)
-            Catch ex10
+            Catch
                 MsgBox("未找到文件：" & strLoginFtpStartName & "。", MsgBoxStyle.Exclamation, "提示")
             End Try
         End If
@@ -447,7 +436,6 @@ Module ModMain
 
     Private Sub GetServerUpdateFiles(ByVal ftp As FtpSupport.FtpConnection, ByVal FtpDir As String, ByVal Path As String)
         Dim finfo As FtpSupport.Win32FindData
-        Dim ex As Exception
         Dim i As Integer
 
         Try
@@ -470,7 +458,7 @@ Module ModMain
                     End If
                 End If
             Next
-        Catch ex
+        Catch
             Throw
         End Try
     End Sub
@@ -528,9 +516,7 @@ Module ModMain
         cst = New CryptoStream(ms, des.CreateDecryptor(byKey, IV), CryptoStreamMode.Write)
         cst.Write(byInput, 0, byInput.Length)
         cst.FlushFinalBlock()
-        Dim tt() As Byte
-        tt = ms.ToArray()
-        Decrypt = System.Text.Encoding.Default.GetString(tt)
+        Decrypt = System.Text.Encoding.Default.GetString(ms.ToArray())
     End Function
 
 End Module
