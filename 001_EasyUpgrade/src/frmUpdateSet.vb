@@ -46,7 +46,7 @@ Public Class frmUpdateSet
         End If
         Dim objWrite As New StreamWriter(Application.StartupPath & "\Upgrade.ini", False, System.Text.Encoding.Default)
 
-        objWrite.WriteLine("Server=" & Trim((txtFtpServer.Text)))
+        objWrite.WriteLine("Server=" & Trim(txtFtpServer.Text))
         objWrite.WriteLine("Dir=" & txtFtpSoftDir.Text)
         objWrite.WriteLine("User=" & txtFtpUser.Text)
         objWrite.WriteLine("Pwd=" & Protect(txtFtpPWD.Text))
