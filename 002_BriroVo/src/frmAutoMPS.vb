@@ -1,5 +1,5 @@
 Friend Class frmAutoMPS
-    Private Sub frmPlanToMPS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmAutoMPS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         EasyUser.SetSkin(Me)
         EasyBill.ContructGrid("PlanMPS", EasyGrid1, Win.EasyWhere.QueryTypeEnum.List, 0)
         EasyGrid1.Connection = Cnn
@@ -27,74 +27,74 @@ Friend Class frmAutoMPS
 
     Private Sub btnAutoToMPS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAutoToMPS.Click
         If MsgBox("确定将选中的生产计划自动安排到相应的工作中心？", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "提示") = MsgBoxResult.Yes Then
-            Dim i, wcid As Integer
-            Dim wcdt As DataTable
-            Dim endt As Date, beginT, tmp As Date
-            Dim offhour As Date
-            Dim vl() As MPSExpandData, macth As Double
-            Dim svr As String
+            Dim i, WorkCenterID As Integer
+            Dim dtWorkCenter As DataTable
+            Dim StartTime As Date, EndTime, CenterEndTime As Date
+            Dim OffWorkTime, NextOnWorkDateTime As Date
+            Dim ExpandData() As MPSExpandData, Hours As Double
+            Dim sSQL As String
             For i = 0 To EasyGrid1.Rows.Count - 1
                 If EasyGrid1.Rows(i).Selected Then
-                    wcid = 0
-                    ' Resetting to Nothing puts endt at year 1, so the first candidate below seeds
-                    ' it and the comparison starts from a real time.
-                    endt = Nothing
-                    wcdt = Cnn.GetDataTable("Select FWorkCenterID from WP_Hours Where FID=" & EasyGrid1.Item(i, "FWorkingProcedureID") _
+                    WorkCenterID = 0
+                    ' Resetting to Nothing puts StartTime at year 1, so the first candidate below
+                    ' seeds it and the comparison starts from a real time.
+                    StartTime = Nothing
+                    dtWorkCenter = Cnn.GetDataTable("Select FWorkCenterID from WP_Hours Where FID=" & EasyGrid1.Item(i, "FWorkingProcedureID") _
                         & " And FMaterielID=" & EasyGrid1.Item(i, "FMaterielID") & " And IsNull(FWorkCenterID,0)>0")
                     ' With no work center tied to this procedure and material, every enabled work
                     ' center is a candidate.
-                    If wcdt.Rows.Count = 0 Then
-                        wcdt = Cnn.GetDataTable("Select FID as FWorkCenterID from Base_WorkCenter Where FDisabled=0")
+                    If dtWorkCenter.Rows.Count = 0 Then
+                        dtWorkCenter = Cnn.GetDataTable("Select FID as FWorkCenterID from Base_WorkCenter Where FDisabled=0")
                     End If
-                    For Each row As DataRow In wcdt.Rows
-                        tmp = Cnn.GetSingleValue("Select Top 1 FEndTime from WorkCenter_MPS Where FWorkCenterID=" & row("FWorkCenterID") & " Order by FEndTime desc")
+                    For Each row As DataRow In dtWorkCenter.Rows
+                        CenterEndTime = Cnn.GetSingleValue("Select Top 1 FEndTime from WorkCenter_MPS Where FWorkCenterID=" & row("FWorkCenterID") & " Order by FEndTime desc")
                         ' A year-1 date means no task is recorded for this work center, so it
                         ' counts as free from now.
-                        If tmp.Year = 1 Then
-                            tmp = Now
+                        If CenterEndTime.Year = 1 Then
+                            CenterEndTime = Now
                         End If
-                        If endt.Year = 1 Then endt = tmp
+                        If StartTime.Year = 1 Then StartTime = CenterEndTime
                         ' With <=, a tie goes to the work center listed later.
-                        If tmp <= endt Then
-                            wcid = row("FWorkCenterID")
-                            endt = tmp
+                        If CenterEndTime <= StartTime Then
+                            WorkCenterID = row("FWorkCenterID")
+                            StartTime = CenterEndTime
                         End If
                     Next
-                    wcdt.Dispose()
-                    wcdt = Nothing
-                    ' wcid stays 0 only when no candidate work center was found; that row is
-                    ' skipped without a message.
-                    If wcid > 0 Then
-                        macth = GetHours(EasyGrid1.Item(i, "FWorkingProcedureID"), wcid, EasyGrid1.Item(i, "FMaterielID"))
+                    dtWorkCenter.Dispose()
+                    dtWorkCenter = Nothing
+                    ' WorkCenterID stays 0 only when no candidate work center was found; that row
+                    ' is skipped without a message.
+                    If WorkCenterID > 0 Then
+                        Hours = GetHours(EasyGrid1.Item(i, "FWorkingProcedureID"), WorkCenterID, EasyGrid1.Item(i, "FMaterielID"))
                         ' With zero unit hours the row is skipped after the message: no task is
                         ' added and the planned quantity stays unchanged.
-                        If macth = 0 Then
+                        If Hours = 0 Then
                             MsgBox(EasyGrid1.Item(i, "FWorkingProcedureName") & "没有设定单位工时！", MsgBoxStyle.Exclamation, "提示")
                         Else
                             ' Total hours are unit hours times the unplanned quantity, e.g. 0.5 h
                             ' × 40 = 20 h.
-                            macth = EasyGrid1.Item(i, "FUnPlanNumber") * macth
-                            ' beginT ends up as endt plus the task hours: 20 hours adds 72000
+                            Hours = EasyGrid1.Item(i, "FUnPlanNumber") * Hours
+                            ' EndTime is StartTime plus the task hours: 20 hours adds 72000
                             ' seconds.
-                            beginT = DateAdd(DateInterval.Second, macth * 3600, endt)
-                            tmp = GetNewOffWorkTime(wcid, endt, beginT, offhour)
-                            ' ReDim vl(6) gives seven elements, indices 0 to 6, one per field
-                            ' below.
-                            ReDim vl(6)
-                            vl(0).FieldName = "FPlanBillID" : vl(0).FieldType = Win.EasyFC.FieldType.Number : vl(0).Value = EasyGrid1.Item(i, "FBillID")
-                            vl(1).FieldName = "FSaleOrderBillID" : vl(1).FieldType = Win.EasyFC.FieldType.Number : vl(1).Value = EasyGrid1.Item(i, "FSaleOrderBillID")
-                            vl(2).FieldName = "FMaterielID" : vl(2).FieldType = Win.EasyFC.FieldType.Number : vl(2).Value = EasyGrid1.Item(i, "FMaterielID")
-                            vl(3).FieldName = "FWorkingProcedureID" : vl(3).FieldType = Win.EasyFC.FieldType.Number : vl(3).Value = EasyGrid1.Item(i, "FWorkingProcedureID")
-                            vl(4).FieldName = "FMouldID" : vl(4).FieldType = Win.EasyFC.FieldType.Number : vl(4).Value = EasyGrid1.Item(i, "FMouldID")
-                            vl(5).FieldName = "FNumber" : vl(5).FieldType = Win.EasyFC.FieldType.Number : vl(5).Value = EasyGrid1.Item(i, "FUnPlanNumber")
-                            vl(6).FieldName = "FComment" : vl(6).FieldType = Win.EasyFC.FieldType.String : vl(6).Value = ""
-                            AppendTask(wcid, 0, macth, endt, beginT, tmp, offhour, Nothing, vl)
+                            EndTime = DateAdd(DateInterval.Second, Hours * 3600, StartTime)
+                            OffWorkTime = GetNewOffWorkTime(WorkCenterID, StartTime, EndTime, NextOnWorkDateTime)
+                            ' ReDim ExpandData(6) gives seven elements, indices 0 to 6, one per
+                            ' field below.
+                            ReDim ExpandData(6)
+                            ExpandData(0).FieldName = "FPlanBillID" : ExpandData(0).FieldType = Win.EasyFC.FieldType.dbeInteger : ExpandData(0).Value = EasyGrid1.Item(i, "FBillID")
+                            ExpandData(1).FieldName = "FSaleOrderBillID" : ExpandData(1).FieldType = Win.EasyFC.FieldType.dbeInteger : ExpandData(1).Value = EasyGrid1.Item(i, "FSaleOrderBillID")
+                            ExpandData(2).FieldName = "FMaterielID" : ExpandData(2).FieldType = Win.EasyFC.FieldType.dbeInteger : ExpandData(2).Value = EasyGrid1.Item(i, "FMaterielID")
+                            ExpandData(3).FieldName = "FWorkingProcedureID" : ExpandData(3).FieldType = Win.EasyFC.FieldType.dbeInteger : ExpandData(3).Value = EasyGrid1.Item(i, "FWorkingProcedureID")
+                            ExpandData(4).FieldName = "FMouldID" : ExpandData(4).FieldType = Win.EasyFC.FieldType.dbeInteger : ExpandData(4).Value = EasyGrid1.Item(i, "FMouldID")
+                            ExpandData(5).FieldName = "FNumber" : ExpandData(5).FieldType = Win.EasyFC.FieldType.dbeInteger : ExpandData(5).Value = EasyGrid1.Item(i, "FUnPlanNumber")
+                            ExpandData(6).FieldName = "FComment" : ExpandData(6).FieldType = Win.EasyFC.FieldType.dbeString : ExpandData(6).Value = ""
+                            AppendTask(WorkCenterID, 0, Hours, StartTime, EndTime, OffWorkTime, NextOnWorkDateTime, Nothing, ExpandData)
                             ' The whole unplanned quantity is added to the plan detail matched on
                             ' the same four keys as the task.
-                            svr = "Update Bill_MPSPlan_Detail set FPlanNumber=isnull(FPlanNumber,0)+" & EasyGrid1.Item(i, "FUnPlanNumber") _
+                            sSQL = "Update Bill_MPSPlan_Detail set FPlanNumber=isnull(FPlanNumber,0)+" & EasyGrid1.Item(i, "FUnPlanNumber") _
                                     & " Where FBillID=" & EasyGrid1.Item(i, "FBillID") & " And FSaleOrderBillID=" & EasyGrid1.Item(i, "FSaleOrderBillID") _
                                     & " And FMaterielID=" & EasyGrid1.Item(i, "FMaterielID") & " And FWorkingProcedureID=" & EasyGrid1.Item(i, "FWorkingProcedureID")
-                            Cnn.Execute(svr)
+                            Cnn.Execute(sSQL)
                         End If
                     End If
                 End If
