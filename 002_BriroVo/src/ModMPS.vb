@@ -147,7 +147,7 @@ Module ModMPS
                 SubHours = Format(DateDiff(DateInterval.Second, StartTime, EndTime) / 3600, "0.##")
                 FName = "FParentWorkCenterID,FParentStartTime,FWorkCenterID,FType,FStartTime,FEndTime,FSubHours,FHours"
                 FValue = WorkCenterID & ",'" & Format(MainStartTime, "yyyy-MM-dd HH:mm:ss") & "'," & WorkCenterID & "," & Type & ",'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") _
-                    & "','" & Format(EndTime, "yyyy-MM-dd HH:mm:ss") & "'," & CStr(SubHours) & "," & Hours
+                    & "','" & Format(EndTime, "yyyy-MM-dd HH:mm:ss") & "'," & SubHours & "," & Hours
                 For i As Integer = 0 To ExpandData.GetUpperBound(0)
                     FName = FName & "," & ExpandData(i).FieldName
                     Mark = EasyFc.GetMark(ExpandData(i).FieldType)
@@ -179,7 +179,7 @@ Module ModMPS
             If SubHours > 0 Then
                 Dim FName As String = "FWorkCenterID,FType,FStartTime,FEndTime,FSubHours,FHours"
                 Dim FValue As String = WorkCenterID & "," & Type & ",'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") _
-                    & "','" & Format(EndTime, "yyyy-MM-dd HH:mm:ss") & "'," & CStr(SubHours) & "," & Hours
+                    & "','" & Format(EndTime, "yyyy-MM-dd HH:mm:ss") & "'," & SubHours & "," & Hours
                 Dim Mark As Char
                 ' ExpandData supplies extra columns. Each value has single quotes doubled and is
                 ' wrapped in the mark GetMark returns for its field type.
@@ -230,7 +230,7 @@ Module ModMPS
         If SubHours > 0 Then
             Dim FName As String = "FParentWorkCenterID,FParentStartTime,FWorkCenterID,FType,FStartTime,FEndTime,FSubHours,FHours"
             Dim FValue As String = WorkCenterID & ",'" & Format(MainStartTime, "yyyy-MM-dd HH:mm:ss") & "'," & WorkCenterID & "," & Type & ",'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") _
-                & "','" & Format(EndTime, "yyyy-MM-dd HH:mm:ss") & "'," & CStr(SubHours) & "," & Hours
+                & "','" & Format(EndTime, "yyyy-MM-dd HH:mm:ss") & "'," & SubHours & "," & Hours
             Dim Mark As Char
             For i As Integer = 0 To ExpandData.GetUpperBound(0)
                 FName = FName & "," & ExpandData(i).FieldName
@@ -265,13 +265,13 @@ Module ModMPS
     ''' values from the last one.
     ''' </summary>
     Public Function SetExpandData(ByVal dr As DataRow, ByVal ExpandData() As MPSExpandData) As MPSExpandData()
-        ExpandData(0).FieldName = "FPlanBillID" : ExpandData(0).FieldType = Win.EasyFC.FieldType.Int : ExpandData(0).Value = dr("FPlanBillID")
-        ExpandData(1).FieldName = "FSaleOrderBillID" : ExpandData(1).FieldType = Win.EasyFC.FieldType.Int : ExpandData(1).Value = dr("FSaleOrderBillID")
-        ExpandData(2).FieldName = "FMaterielID" : ExpandData(2).FieldType = Win.EasyFC.FieldType.Int : ExpandData(2).Value = dr("FMaterielID")
-        ExpandData(3).FieldName = "FWorkingProcedureID" : ExpandData(3).FieldType = Win.EasyFC.FieldType.Int : ExpandData(3).Value = dr("FWorkingProcedureID")
-        ExpandData(4).FieldName = "FMouldID" : ExpandData(4).FieldType = Win.EasyFC.FieldType.Int : ExpandData(4).Value = dr("FMouldID")
-        ExpandData(5).FieldName = "FNumber" : ExpandData(5).FieldType = Win.EasyFC.FieldType.Int : ExpandData(5).Value = dr("FNumber")
-        ExpandData(6).FieldName = "FComment" : ExpandData(6).FieldType = Win.EasyFC.FieldType.Text : ExpandData(6).Value = dr("FComment")
+        ExpandData(0).FieldName = "FPlanBillID" : ExpandData(0).FieldType = Win.EasyFC.FieldType.dbeInteger : ExpandData(0).Value = dr("FPlanBillID")
+        ExpandData(1).FieldName = "FSaleOrderBillID" : ExpandData(1).FieldType = Win.EasyFC.FieldType.dbeInteger : ExpandData(1).Value = dr("FSaleOrderBillID")
+        ExpandData(2).FieldName = "FMaterielID" : ExpandData(2).FieldType = Win.EasyFC.FieldType.dbeInteger : ExpandData(2).Value = dr("FMaterielID")
+        ExpandData(3).FieldName = "FWorkingProcedureID" : ExpandData(3).FieldType = Win.EasyFC.FieldType.dbeInteger : ExpandData(3).Value = dr("FWorkingProcedureID")
+        ExpandData(4).FieldName = "FMouldID" : ExpandData(4).FieldType = Win.EasyFC.FieldType.dbeInteger : ExpandData(4).Value = dr("FMouldID")
+        ExpandData(5).FieldName = "FNumber" : ExpandData(5).FieldType = Win.EasyFC.FieldType.dbeInteger : ExpandData(5).Value = dr("FNumber")
+        ExpandData(6).FieldName = "FComment" : ExpandData(6).FieldType = Win.EasyFC.FieldType.dbeString : ExpandData(6).Value = dr("FComment")
         SetExpandData = ExpandData
     End Function
     ''' <summary>
@@ -435,7 +435,6 @@ Module ModMPS
             Dim drTo As DataRow = Cnn.GetSingleRow(sSQL)
             If drTo Is Nothing Then Return False
             Cnn.BeginTrans()
-            Dim ex As Exception
             Try
                 Dim dtMain As DataTable, dtBreak As DataTable
                 ' Moving later: the main blocks after the moved one, up to and including the
@@ -512,7 +511,7 @@ Module ModMPS
                 dtBreak.Dispose()
                 dtBreak = Nothing
                 Return True
-            Catch ex
+            Catch ex As Exception
                 Cnn.RollbackTrans()
                 MsgBox("移动块失败，信息：" & ex.Message, MsgBoxStyle.Exclamation, "提示")
                 Return False
@@ -547,7 +546,6 @@ Module ModMPS
                 End If
             End If
             Cnn.BeginTrans()
-            Dim ex As Exception
             Try
                 ' DeleteTask closes the gap on the source centre. It and InsertTask run inside
                 ' this transaction.
@@ -575,7 +573,7 @@ Module ModMPS
                 End If
                 Cnn.CommitTrans()
                 Return True
-            Catch ex
+            Catch ex As Exception
                 Cnn.RollbackTrans()
                 MsgBox("移动块失败，信息：" & ex.Message, MsgBoxStyle.Exclamation, "提示")
                 Return False
@@ -685,7 +683,7 @@ Module ModMPS
     End Function
     Public Function AddBlock(ByVal WorkCenterID As Integer) As Boolean
         Dim fm As New frmMPSEdit
-        fm.AddOrEdit = Win.EasyUser.DBKeyAddOrEdit.Add
+        fm.AddOrEdit = Win.EasyUser.DBKeyAddOrEdit.dbeAdd
         fm.WorkCenterID = WorkCenterID
         If fm.ShowDialog = Windows.Forms.DialogResult.OK Then
             AddBlock = True
@@ -701,7 +699,7 @@ Module ModMPS
             MsgBox("插入点之后已有已开工或完工的任务，不能插入！", MsgBoxStyle.Exclamation, "提示")
         Else
             Dim fm As New frmMPSEdit
-            fm.AddOrEdit = Win.EasyUser.DBKeyAddOrEdit.Add
+            fm.AddOrEdit = Win.EasyUser.DBKeyAddOrEdit.dbeAdd
             fm.InsertBeforeWorkCenterID = WorkCenterID
             fm.InsertBeforeStartTime = StartTime
             If fm.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -731,7 +729,7 @@ Module ModMPS
                 ' Main blocks open the full edit form; child segments open only the overtime form.
                 If dr.Item("FParentWorkCenterID") = 0 Then
                     Dim fm As New frmMPSEdit
-                    fm.AddOrEdit = Win.EasyUser.DBKeyAddOrEdit.Edit
+                    fm.AddOrEdit = Win.EasyUser.DBKeyAddOrEdit.dbeEdit
                     fm.WorkCenterID = WorkCenterID
                     fm.StartTime = StartTime
                     If fm.ShowDialog = Windows.Forms.DialogResult.OK Then

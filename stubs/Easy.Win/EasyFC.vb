@@ -3,13 +3,9 @@
 ' Imported as a type by frmMPSEdit.vb: no Shared members, and no nested type but FieldType.
 Namespace Easy.Win
     Public Class EasyFC
-        ''' <summary>Field types; the spellings the different files use for one kind have equal values.</summary>
+        ''' <summary>Field types: numeric, or text that is quoted in SQL.</summary>
         Public Enum FieldType
-            Int = 0
-            Number = 0
             dbeInteger = 0
-            Text = 1
-            [String] = 1
             dbeString = 1
         End Enum
 
@@ -23,7 +19,7 @@ Namespace Easy.Win
 
         ''' <summary>The mark around a value in SQL: a quote for text, a blank for numbers.</summary>
         Public Function GetMark(ByVal t As FieldType) As Char
-            If t = FieldType.Text Then Return "'"c
+            If t = FieldType.dbeString Then Return "'"c
             Return " "c
         End Function
 

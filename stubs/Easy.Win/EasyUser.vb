@@ -6,9 +6,7 @@
 Namespace Easy.Win.EasyUser
 
     Public Enum DBKeyAddOrEdit
-        Add = 0
         dbeAdd = 0
-        Edit = 1
         dbeEdit = 1
     End Enum
 

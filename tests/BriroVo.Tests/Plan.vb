@@ -41,7 +41,7 @@ Friend Module Plan
         Dim values() As Object = {If(mat > 0, 1, 0), If(mat > 0, 1, 0), mat, wp, 0, number, comment}
         Dim d(6) As ModMPS.MPSExpandData
         For i As Integer = 0 To 6
-            d(i).FieldName = names(i) : d(i).FieldType = If(i = 6, EasyFC.FieldType.Text, EasyFC.FieldType.Int) : d(i).Value = values(i)
+            d(i).FieldName = names(i) : d(i).FieldType = If(i = 6, EasyFC.FieldType.dbeString, EasyFC.FieldType.dbeInteger) : d(i).Value = values(i)
         Next
         Return d
     End Function
