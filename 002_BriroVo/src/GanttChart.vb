@@ -8,7 +8,7 @@ Public Class GanttChart
     Private m_StartDate As Date = Now.Date
     Private m_EndDate As Date
     Private m_RowHeight As Integer = 40
-    Private Rows As Integer = 0
+    Private m_RowCount As Integer = 0
 
     Public Property StartDate() As Date
         Get
@@ -98,7 +98,7 @@ Public Class GanttChart
 
     Private Sub Panel1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
         ' One line is drawn under each row; with no rows nothing is drawn.
-        For i As Integer = 1 To Rows
+        For i As Integer = 1 To m_RowCount
             Call e.Graphics.DrawLine(Pens.Gray, lblProject.Width, i * m_RowHeight, lblProject.Width + GanttRuler1.Width, i * m_RowHeight)
         Next
     End Sub
@@ -114,16 +114,16 @@ Public Class GanttChart
         l.Width = lblProject.Width
         l.Height = m_RowHeight
         l.Left = 0
-        ' Top is taken before Rows is incremented, so the first header sits at 0.
-        l.Top = Rows * m_RowHeight
+        ' Top is taken before m_RowCount is incremented, so the first header sits at 0.
+        l.Top = m_RowCount * m_RowHeight
         ' Headers and blocks share the handler, so a right-click on them opens the same menu.
         AddHandler l.MouseUp, AddressOf GanttRuler1_MouseUp
         Panel1.Controls.Add(l)
-        Rows += 1
+        m_RowCount += 1
 
         ' Returns the 1-based number of the row just added, for use as the Row argument of
         ' AddWorkBlock.
-        Return Rows
+        Return m_RowCount
     End Function
 
     Public Sub AddWorkBlock(ByVal Row As Integer, ByVal StartTime As Date, ByVal EndTime As Date, Optional ByVal Text As String = Nothing, Optional ByVal ToolTipText As String = Nothing)
@@ -165,7 +165,7 @@ Public Class GanttChart
             c.Dispose()
         Next
         Panel1.Controls.Clear()
-        Rows = 0
+        m_RowCount = 0
     End Sub
 
     Public Property Zoom() As ZoomEnum

@@ -250,8 +250,8 @@ Public Class GanttMPS
     End Sub
 
     '鼠拖块
-    Private StarX As Integer
-    Private StarY As Integer
+    Private StartX As Integer
+    Private StartY As Integer
     Private _MouseDowned As Boolean
     Private DragBlock_Top As Integer
     Private DragBlock_Left As Integer
@@ -277,8 +277,8 @@ Public Class GanttMPS
             End While
 
             _MouseDowned = True
-            StarX = e.X
-            StarY = e.Y
+            StartX = e.X
+            StartY = e.Y
             DragBlock_Top = sender.Top
             DragBlock_Left = sender.Left
         End If
@@ -287,18 +287,17 @@ Public Class GanttMPS
     '鼠拖块移动
     Private Sub Block_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If e.Button = System.Windows.Forms.MouseButtons.Left And _MouseDowned Then
-            Dim sen As Object = sender
-            sen.Cursor = Cursors.SizeAll
+            sender.Cursor = Cursors.SizeAll
             ' e.X and e.Y are relative to the block, which moves by the same offset, so the grab
             ' point stays under the cursor.
-            sen.Top = sen.Top + e.Y - StarY
-            sen.Left = sen.Left + e.X - StarX
+            sender.Top = sender.Top + e.Y - StartY
+            sender.Left = sender.Left + e.X - StartX
             Dim b As GanttBlock = sender.NextBlock
             While b Is Nothing = False
                 If b.ParentWorkCenterID = sender.WorkCenterID And b.ParentStartTime = sender.StartTime Then
                     With b
-                        .Top = .Top + e.Y - StarY
-                        .Left = .Left + e.X - StarX
+                        .Top = .Top + e.Y - StartY
+                        .Left = .Left + e.X - StartX
                     End With
                     b = b.NextBlock
                 Else
@@ -358,7 +357,7 @@ Public Class GanttMPS
         ElseIf e.Button = System.Windows.Forms.MouseButtons.Right Then
             ActiveBlock = sender
             ' Top-level blocks get the full block menu. Children get the overtime edit menu, and
-            ' Trip blocks get no menu.
+            ' break blocks get no menu.
             If sender.ParentWorkCenterID = 0 Then
                 C1ContextMenu1_Block.ShowContextMenu(sender, e.Location)
             ElseIf ActiveBlock.BlockType <> BlockTypeEnum.Break Then
@@ -367,64 +366,63 @@ Public Class GanttMPS
         End If
     End Sub
     Private Sub GetMoveToTarget(ByVal sender As Object)
-        Dim b As Object
-        Dim B1 As GanttBlock
-        Dim WC As WorkCenter = Nothing
-        Dim WC1 As WorkCenter = Nothing
-        Dim WC2 As WorkCenter = Nothing
-        For Each b In Panel1.Controls
-            If TypeOf b Is WorkCenter Then
-                If WC1 Is Nothing Then
-                    WC1 = b
-                ElseIf b.Top < WC1.Top Then
-                    WC1 = b
+        Dim ctl As Object
+        Dim Block As GanttBlock
+        Dim Target As WorkCenter = Nothing
+        Dim TopWorkCenter As WorkCenter = Nothing
+        Dim BottomWorkCenter As WorkCenter = Nothing
+        For Each ctl In Panel1.Controls
+            If TypeOf ctl Is WorkCenter Then
+                If TopWorkCenter Is Nothing Then
+                    TopWorkCenter = ctl
+                ElseIf ctl.Top < TopWorkCenter.Top Then
+                    TopWorkCenter = ctl
                 End If
-                If WC2 Is Nothing Then
-                    WC2 = b
-                ElseIf b.Top > WC2.Top Then
-                    WC2 = b
+                If BottomWorkCenter Is Nothing Then
+                    BottomWorkCenter = ctl
+                ElseIf ctl.Top > BottomWorkCenter.Top Then
+                    BottomWorkCenter = ctl
                 End If
                 ' The target row is the last work center whose three-quarter line lies at or above
                 ' the dragged block's bottom. With a row height of 40 and a row at Top 80, the
                 ' block's bottom must reach 110. Work centers keep their add order in Controls, so
                 ' the last match is the lowest qualifying row.
-                If sender.Top + sender.Height >= b.Top + b.Height / 2 + b.Height / 4 Then
-                    WC = b
+                If sender.Top + sender.Height >= ctl.Top + ctl.Height / 2 + ctl.Height / 4 Then
+                    Target = ctl
                 End If
             End If
         Next
         ' If no row qualifies, the block is above the first row's three-quarter line, so the
         ' topmost or bottommost row is used. This needs at least one work center row.
-        If WC Is Nothing Then
-            If sender.Top < WC1.Top Then
-                WC = WC1
+        If Target Is Nothing Then
+            If sender.Top < TopWorkCenter.Top Then
+                Target = TopWorkCenter
             Else
-                WC = WC2
+                Target = BottomWorkCenter
             End If
         End If
-        MoveToWorkCenterID = WC.WorkCenterID
-        B1 = Nothing
-        B1 = WC.FirstBlock
-        If B1 Is Nothing Then
+        MoveToWorkCenterID = Target.WorkCenterID
+        Block = Target.FirstBlock
+        If Block Is Nothing Then
             ' Nothing here is the zero Date. An empty row takes the move at its start, and the
             ' flag sits at the row header's right edge.
             MoveToStartTime = Nothing
-            InsertFlag.Left = WC.Left + WC.Width
-            InsertFlag.Top = WC.Top
+            InsertFlag.Left = Target.Left + Target.Width
+            InsertFlag.Top = Target.Top
             InsertFlag.BringToFront()
             InsertFlag.Visible = True
         Else
             ' Dropping left of the first block inserts before it, but only when that block is a
             ' top-level block and is not the one being dragged.
-            If sender.Left < B1.Left Then
-                If sender Is B1 Then
+            If sender.Left < Block.Left Then
+                If sender Is Block Then
                     MoveToStartTime = Nothing
                     InsertFlag.Visible = False
                 Else
-                    If B1.ParentWorkCenterID = 0 Then
-                        MoveToStartTime = B1.StartTime
-                        InsertFlag.Left = WC.Left + WC.Width
-                        InsertFlag.Top = WC.Top
+                    If Block.ParentWorkCenterID = 0 Then
+                        MoveToStartTime = Block.StartTime
+                        InsertFlag.Left = Target.Left + Target.Width
+                        InsertFlag.Top = Target.Top
                         InsertFlag.BringToFront()
                         InsertFlag.Visible = True
                     Else
@@ -436,42 +434,42 @@ Public Class GanttMPS
                 ' This walks the chain for the block whose left edge is just left of the dropped
                 ' block, skipping the dragged block itself. The last block is taken when the drop
                 ' lies right of it.
-                Dim b2 As GanttBlock = B1
-                B1 = Nothing
-                While b2 Is Nothing = False
-                    If sender Is b2 Then
-                    ElseIf sender.Left > b2.Left Then
-                        If b2.NextBlock Is Nothing = False Then
-                            If sender.Left < b2.NextBlock.Left Then
-                                B1 = b2
+                Dim LastBlock As GanttBlock = Block
+                Block = Nothing
+                While LastBlock Is Nothing = False
+                    If sender Is LastBlock Then
+                    ElseIf sender.Left > LastBlock.Left Then
+                        If LastBlock.NextBlock Is Nothing = False Then
+                            If sender.Left < LastBlock.NextBlock.Left Then
+                                Block = LastBlock
                                 Exit While
                             End If
                         Else
-                            B1 = b2
+                            Block = LastBlock
                         End If
                     End If
-                    b2 = b2.NextBlock
+                    LastBlock = LastBlock.NextBlock
                 End While
-                If B1 Is Nothing Then
+                If Block Is Nothing Then
                     MoveToStartTime = Nothing
                     InsertFlag.Visible = False
                 Else
                     ' Dropping right after one of the dragged block's own children would leave it
                     ' in place, so no target is shown.
-                    If B1.ParentWorkCenterID = sender.WorkCenterID AndAlso B1.ParentStartTime = sender.StartTime Then
+                    If Block.ParentWorkCenterID = sender.WorkCenterID AndAlso Block.ParentStartTime = sender.StartTime Then
                         MoveToStartTime = Nothing
                         InsertFlag.Visible = False
                     Else
-                        If B1.NextBlock Is Nothing = False Then
+                        If Block.NextBlock Is Nothing = False Then
                             ' The drop may not land between a block and a child generated from it,
                             ' so the next block must be top-level.
-                            If B1.NextBlock.ParentWorkCenterID = 0 Then
-                                ' Moving right within the same row targets B1's start time. Other
-                                ' moves target B1's end time.
-                                If B1.WorkCenterID = sender.WorkCenterID And sender.Left >= DragBlock_Left Then
-                                    MoveToStartTime = B1.StartTime
+                            If Block.NextBlock.ParentWorkCenterID = 0 Then
+                                ' Moving right within the same row targets the block's start time.
+                                ' Other moves target its end time.
+                                If Block.WorkCenterID = sender.WorkCenterID And sender.Left >= DragBlock_Left Then
+                                    MoveToStartTime = Block.StartTime
                                 Else
-                                    MoveToStartTime = B1.EndTime
+                                    MoveToStartTime = Block.EndTime
                                 End If
                             Else
                                 MoveToStartTime = Nothing
@@ -481,12 +479,12 @@ Public Class GanttMPS
                         Else
                             ' The last block on screen may still be followed by a stored record. A
                             ' generated child after it blocks the drop here too.
-                            Dim RowID As Integer = Cnn.GetSingleValue("Select Top 1 IsNull(FParentWorkCenterID,0) from WorkCenter_MPS Where FWorkCenterID=" & MoveToWorkCenterID & " And FStartTime>'" & Format(B1.StartTime, "yyyy-MM-dd HH:mm:ss") & "' Order by FStartTime")
-                            If RowID = 0 Then
-                                If B1.WorkCenterID = sender.WorkCenterID Then
-                                    MoveToStartTime = B1.StartTime
+                            Dim NextParentWorkCenterID As Integer = Cnn.GetSingleValue("Select Top 1 IsNull(FParentWorkCenterID,0) from WorkCenter_MPS Where FWorkCenterID=" & MoveToWorkCenterID & " And FStartTime>'" & Format(Block.StartTime, "yyyy-MM-dd HH:mm:ss") & "' Order by FStartTime")
+                            If NextParentWorkCenterID = 0 Then
+                                If Block.WorkCenterID = sender.WorkCenterID Then
+                                    MoveToStartTime = Block.StartTime
                                 Else
-                                    MoveToStartTime = B1.EndTime
+                                    MoveToStartTime = Block.EndTime
                                 End If
                             Else
                                 MoveToStartTime = Nothing
@@ -494,8 +492,8 @@ Public Class GanttMPS
                                 Exit Sub
                             End If
                         End If
-                        InsertFlag.Left = B1.Left + B1.Width
-                        InsertFlag.Top = B1.Top
+                        InsertFlag.Left = Block.Left + Block.Width
+                        InsertFlag.Top = Block.Top
                         InsertFlag.BringToFront()
                         InsertFlag.Visible = True
                     End If
@@ -579,7 +577,7 @@ Public Class GanttMPS
     End Sub
     Private Sub cmdEditBlock_Click(ByVal sender As Object, ByVal e As C1.Win.C1Command.ClickEventArgs) Handles cmdEditBlock.Click
         If sender.Enabled = False Then Exit Sub
-        ' Trip blocks are never edited.
+        ' Break blocks are never edited.
         If ActiveBlock.BlockType = BlockTypeEnum.Break Then Exit Sub
         If EditBlock(ActiveBlock.WorkCenterID, ActiveBlock.StartTime) Then
             DrawGanttChart()

@@ -3,13 +3,13 @@ Public Class GraphMPS
     Inherits System.Windows.Forms.UserControl
 
     Private WithEvents UserEvent As Easy.Win.EasyUser.EventHandler
-    Private Sub ChartMPS_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub GraphMPS_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         ' Clearing the WithEvents field removes the SkinChanged handler from the shared event
         ' source.
         UserEvent = Nothing
     End Sub
 
-    Private Sub ChartMPS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub GraphMPS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         UserEvent = EasyUser.EventHandler
 
         If EasyUser.Skin IsNot Nothing Then
@@ -154,7 +154,7 @@ Public Class GraphMPS
         cmdEditBlock_Click(cmdEditBlock, Nothing)
     End Sub
 
-    Private StarX As Integer, StarY As Integer, _MouseDowned As Boolean
+    Private StartX As Integer, StartY As Integer, _MouseDowned As Boolean
 
     Private DragBlock_Top As Integer
     Private DragBlock_Left As Integer
@@ -184,8 +184,8 @@ Public Class GraphMPS
             End While
 
             _MouseDowned = True
-            StarX = e.X
-            StarY = e.Y
+            StartX = e.X
+            StartY = e.Y
             ' The saved position is used for snap-back and for the direction test in
             ' GetMoveToTarget.
             DragBlock_Top = sender.Top
@@ -198,16 +198,16 @@ Public Class GraphMPS
             sender.Cursor = Cursors.SizeAll
             ' e is relative to the block, which itself moves, so each event adds only the offset
             ' from the grab point.
-            sender.Top = sender.Top + e.Y - StarY
-            sender.Left = sender.Left + e.X - StarX
+            sender.Top = sender.Top + e.Y - StartY
+            sender.Left = sender.Left + e.X - StartX
 
             Dim Block As GraphBlock = sender.NextBlock
             While Block IsNot Nothing
                 If Not (Block.ParentWorkCenterID = sender.WorkCenterID And Block.ParentStartTime = sender.StartTime) Then
                     Exit While
                 End If
-                Block.Top = Block.Top + e.Y - StarY
-                Block.Left = Block.Left + e.X - StarX
+                Block.Top = Block.Top + e.Y - StartY
+                Block.Left = Block.Left + e.X - StartX
 
                 Block = Block.NextBlock
             End While
@@ -269,7 +269,7 @@ Public Class GraphMPS
             Me.ActiveBlock = sender
 
             ' Main blocks get the full menu. Generated blocks get only the overtime edit, and
-            ' lunch blocks get no menu.
+            ' break blocks get no menu.
             If sender.ParentWorkCenterID = 0 Then
                 Me.C1ContextMenu_Block.ShowContextMenu(sender, e.Location)
             Else
@@ -285,23 +285,21 @@ Public Class GraphMPS
     Private MoveToStartTime As Date
     Private Sub GetMoveToTarget(ByVal sender As Object)
         Dim Target As WorkCenter = Nothing
-        Dim MaxTopWorkCenter As WorkCenter = Nothing
-        Dim MinTopWorkCenter As WorkCenter = Nothing
+        Dim TopWorkCenter As WorkCenter = Nothing
+        Dim BottomWorkCenter As WorkCenter = Nothing
 
         For Each ctl In Me.Controls
             If TypeOf ctl Is WorkCenter Then
-                ' Despite the names, MaxTopWorkCenter ends up as the row with the smallest Top
-                ' (topmost on screen) and MinTopWorkCenter as the row with the largest Top.
-                If MaxTopWorkCenter Is Nothing Then
-                    MaxTopWorkCenter = ctl
-                ElseIf ctl.Top < MaxTopWorkCenter.Top Then
-                    MaxTopWorkCenter = ctl
+                If TopWorkCenter Is Nothing Then
+                    TopWorkCenter = ctl
+                ElseIf ctl.Top < TopWorkCenter.Top Then
+                    TopWorkCenter = ctl
                 End If
 
-                If MinTopWorkCenter Is Nothing Then
-                    MinTopWorkCenter = ctl
-                ElseIf ctl.Top > MinTopWorkCenter.Top Then
-                    MinTopWorkCenter = ctl
+                If BottomWorkCenter Is Nothing Then
+                    BottomWorkCenter = ctl
+                ElseIf ctl.Top > BottomWorkCenter.Top Then
+                    BottomWorkCenter = ctl
                 End If
 
                 ' Dropping onto a row needs the dragged block's bottom edge past three quarters of
@@ -315,13 +313,12 @@ Public Class GraphMPS
         If Target Is Nothing Then
             ' If no row passed the test, a block above the top row goes to the top row and any
             ' other goes to the bottom row. At least one work centre row must exist here.
-            If sender.Top < MaxTopWorkCenter.Top Then Target = MaxTopWorkCenter Else Target = MinTopWorkCenter
+            If sender.Top < TopWorkCenter.Top Then Target = TopWorkCenter Else Target = BottomWorkCenter
         End If
 
         MoveToWorkCenterID = Target.WorkCenterID
 
-        Dim Block As GraphBlock = Nothing
-        Block = Target.FirstBlock
+        Dim Block As GraphBlock = Target.FirstBlock
 
         If Block Is Nothing Then
             ' On an empty row, the minimum Date is passed as the target start with the flag shown
@@ -415,9 +412,9 @@ Public Class GraphMPS
 
                 ' When the row shows no further block, the database is asked whether the next
                 ' stored record is a generated child. A drop there is refused for the same reason.
-                Dim NextBlockWorkCenterID As Integer = Cnn.GetSingleValue("Select Top 1 IsNull(FParentWorkCenterID,0) from WorkCenter_MPS" & _
+                Dim NextParentWorkCenterID As Integer = Cnn.GetSingleValue("Select Top 1 IsNull(FParentWorkCenterID,0) from WorkCenter_MPS" & _
                                                          " Where FWorkCenterID=" & MoveToWorkCenterID & " And FStartTime>'" & Format(Block.StartTime, "yyyy-MM-dd HH:mm:ss") & "' Order by FStartTime")
-                If NextBlockWorkCenterID = 0 Then
+                If NextParentWorkCenterID = 0 Then
                     If Block.WorkCenterID = sender.WorkCenterID Then
                         MoveToStartTime = Block.StartTime
                     Else

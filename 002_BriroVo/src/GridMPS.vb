@@ -178,7 +178,7 @@ Public Class GridMPS
     ''' center is also a child.
     ''' </summary>
     Private Sub Grid_BeforeDragRow(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.DragRowColEventArgs) Handles Grid.BeforeDragRow
-        Dim dblMaxStartTime As Integer
+        Dim NextParentWorkCenterID As Integer
         Dim lngWorkCenterID As Integer
         Dim datStartTime As Date
         If m_WorkCenterID = 0 Then
@@ -196,9 +196,9 @@ Public Class GridMPS
             Exit Sub
         End If
         If e.Position > e.Row Then
-            dblMaxStartTime = Cnn.GetSingleValue("Select Top 1 IsNull(FParentWorkCenterID,0) from WorkCenter_MPS Where FWorkCenterID=" & Grid(e.Position, "FWorkCenterID") & _
+            NextParentWorkCenterID = Cnn.GetSingleValue("Select Top 1 IsNull(FParentWorkCenterID,0) from WorkCenter_MPS Where FWorkCenterID=" & Grid(e.Position, "FWorkCenterID") & _
                                                  " And FStartTime>'" & Format(Grid(e.Position, "FStartTime"), "yyyy-MM-dd HH:mm:ss") & "' Order by FStartTime")
-            If dblMaxStartTime > 0 Then
+            If NextParentWorkCenterID > 0 Then
                 e.Cancel = True
                 Exit Sub
             End If
@@ -310,18 +310,15 @@ Public Class GridMPS
     End Sub
     Private Sub C1ContextMenu1_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles C1ContextMenu1.Popup
         If Grid.Row >= 0 Then
-            ' Each flag works out to Not m_ReadOnly. Not False is -1, and 1 And -1 = 1, so CBool
-            ' gives True. Not True is 0, and 1 And 0 = 0. In the move items, (m_WorkCenterID > 0)
-            ' adds one more -1 or 0 to the same And. Rows with a parent work center can't be
-            ' inserted before, deleted or moved.
-            cmdInsert.Enabled = CBool(1 And Not m_ReadOnly) And _
+            ' Rows with a parent work center can't be inserted before, deleted or moved.
+            cmdInsert.Enabled = Not m_ReadOnly And _
                 Grid(, "FParentWorkCenterID") = 0
-            cmdEdit.Enabled = (1 And Not m_ReadOnly)
-            cmdDelete.Enabled = CBool(1 And Not m_ReadOnly) And _
+            cmdEdit.Enabled = Not m_ReadOnly
+            cmdDelete.Enabled = Not m_ReadOnly And _
                 Grid(, "FParentWorkCenterID") = 0
-            cmdMoveDown.Enabled = CBool(1 And Not m_ReadOnly And (m_WorkCenterID > 0)) And _
+            cmdMoveDown.Enabled = Not m_ReadOnly And m_WorkCenterID > 0 And _
                 Grid(, "FParentWorkCenterID") = 0
-            cmdMoveUp.Enabled = CBool(1 And Not m_ReadOnly And (m_WorkCenterID > 0)) And _
+            cmdMoveUp.Enabled = Not m_ReadOnly And m_WorkCenterID > 0 And _
                 Grid(, "FParentWorkCenterID") = 0
             cmdSetStart.Enabled = True
             cmdSetFinished.Enabled = True
