@@ -93,7 +93,7 @@ Partial Class frmGantt
 
     End Sub
     Friend WithEvents GanttChart1 As Global.BriroVo.GanttChart
-    Friend WithEvents cmbSaleOrder As Easy.win.EasyBill.BillDataComboBox
+    Friend WithEvents cmbSaleOrder As Easy.Win.EasyBill.BillDataComboBox
     Friend WithEvents btnClose As System.Windows.Forms.Button
     Friend WithEvents btnRefresh As System.Windows.Forms.Button
 End Class

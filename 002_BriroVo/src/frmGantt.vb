@@ -4,8 +4,8 @@ Imports Easy.Win.Input
 Friend Class frmGantt
     Private WithEvents UserEvent As Easy.Win.EasyUser.EventHandler
 
-    Private Sub cmbSaleOrder_ValueChanged(ByVal sender As System.Object, ByVal e As Easy.win.Input.ValueChangedEventArgs) Handles cmbSaleOrder.ValueChanged
-        If cmbSaleOrder.Value > CLng(0) Then
+    Private Sub cmbSaleOrder_ValueChanged(ByVal sender As System.Object, ByVal e As Easy.Win.Input.ValueChangedEventArgs) Handles cmbSaleOrder.ValueChanged
+        If cmbSaleOrder.Value > 0 Then
             GanttChart1.DrawGanttChart()
         End If
     End Sub
@@ -44,7 +44,7 @@ Friend Class frmGantt
         sql = "Select b.FMaterielID,m.FName as FMaterielName from Bill_MPSPlan_Base a inner join Bill_MPSPlan_Detail b on a.FBillID=b.FBillID left outer join Base_Materiel m on b.FMaterielID=m.FID Where a.FCheck1=1 And b.FSaleOrderBillID=" & CLng(cmbSaleOrder.Value) & " Group by b.FMaterielID,m.FName"
         dt = ModMPS.Cnn.GetDataTable(sql)
         For Each dr In dt.Rows
-            rowIndex = GanttChart1.AddRowHeader(CInt(dr.Item("FMaterielID")), dr.Item("FMaterielName") & "")
+            rowIndex = GanttChart1.AddRowHeader(dr.Item("FMaterielID"), dr.Item("FMaterielName") & "")
             If GanttChart1.Zoom = ZoomEnum.Day Then
                 ' Dates are cut to yyyy-mm-dd (style 120) and made distinct, so each material gets
                 ' one row per start/end day pair; 2009-10-13 08:00 becomes 2009-10-13.
@@ -59,10 +59,10 @@ Friend Class frmGantt
                             GanttChart1.AddWorkBlock(rowIndex, lastTime, lastTime.AddDays(1), Nothing, Nothing)
                         End If
                     End If
-                    lastTime = CDate(drMO.Item("FStartTime"))
+                    lastTime = drMO.Item("FStartTime")
                     ' EndDate only grows, ending at the latest end time among the blocks.
                     If drMO.Item("FEndTime") > GanttChart1.EndDate Then
-                        GanttChart1.EndDate = CDate(drMO.Item("FEndTime"))
+                        GanttChart1.EndDate = drMO.Item("FEndTime")
                     End If
                 Next
                 If lastTime.Year > 1 Then GanttChart1.AddWorkBlock(rowIndex, lastTime, lastTime.AddDays(1), Nothing, Nothing)
@@ -72,14 +72,14 @@ Friend Class frmGantt
                 dtMO = ModMPS.Cnn.GetDataTable("Select p.FBillNo as FPlanBillNo,o.FBillNo as FSaleOrderBillNo,mt.FName as FMaterielName,md.FName as FMouldName,wp.FName as FWPName,a.FComment,a.FStartTime,a.FEndTime from WorkCenter_MPS a left outer join Base_Mould md on a.FMouldID=md.FID left outer join Base_Materiel mt on a.FMaterielID=mt.FID left outer join Base_WorkingProcedure wp on a.FWorkingProcedureID=wp.FID left outer join Bill_MPSPlan_Base p on a.FPlanBillID=p.FBillID left outer join Bill_SaleOrder_Base o on a.FSaleOrderBillID=o.FBillID Where a.FSaleOrderBillID=" & CLng(cmbSaleOrder.Value) & " And FMaterielID=" & CLng(dr.Item("FMaterielID")))
                 For Each drMO In dtMO.Rows
                     Dim strTips As String
-                    strTips = "时间:" & drMo.Item("FStartTime") & "至" & drMo.Item("FEndTime") & vbLf _
-                    & "物料:" & drMo.Item("FMaterielName") & vbLf _
-                    & "工序:" & drMo.Item("FWPName") & vbLf _
-                    & "模具:" & drMo.Item("FMouldName") & vbLf _
-                    & "备注:" & drMo.Item("FComment")
-                    GanttChart1.AddWorkBlock(rowIndex, CDate(drMo.Item("FStartTime")), CDate(drMo.Item("FEndTime")), Nothing, strTips)
+                    strTips = "时间:" & drMO.Item("FStartTime") & "至" & drMO.Item("FEndTime") & vbLf _
+                    & "物料:" & drMO.Item("FMaterielName") & vbLf _
+                    & "工序:" & drMO.Item("FWPName") & vbLf _
+                    & "模具:" & drMO.Item("FMouldName") & vbLf _
+                    & "备注:" & drMO.Item("FComment")
+                    GanttChart1.AddWorkBlock(rowIndex, drMO.Item("FStartTime"), drMO.Item("FEndTime"), Nothing, strTips)
                     If drMO.Item("FEndTime") > GanttChart1.EndDate Then
-                        GanttChart1.EndDate = CDate(drMO.Item("FEndTime"))
+                        GanttChart1.EndDate = drMO.Item("FEndTime")
                     End If
                 Next
                 dtMO.Dispose()
@@ -91,7 +91,7 @@ Friend Class frmGantt
     End Sub
 
     Private Sub btnRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.Click
-        If cmbSaleOrder.Value > CLng(0) Then
+        If cmbSaleOrder.Value > 0 Then
             GanttChart1.DrawGanttChart()
         End If
     End Sub

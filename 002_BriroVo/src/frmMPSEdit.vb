@@ -16,7 +16,7 @@ Friend Class frmMPSEdit
     ''' </summary>
     Dim PriorFreeBlockStartTime As DateTime, PriorFreeBlockEndTime As DateTime
     Dim NextOnWorkDateTime As DateTime
-    Private Sub frmAPSEdit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMPSEdit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         EasyUser.SetSkin(Me)
         Me.cmbOrder.Connection = Cnn
         ' Insert mode locks the centre and starts at the entry it is put before. StartTime must be
@@ -38,7 +38,7 @@ Friend Class frmMPSEdit
             Me.Text = "生产排程-修改"
             ' The row is found by work centre and start time to the second. If none matches, the
             ' fields stay empty but the locks below still apply.
-            Dim drTask As DataRow = Cnn.GetSingleRow("Select * from WorkCenter_MPS Where FWorkCenterID=" & CStr(Me.WorkCenterID) & " And FStartTime='" & Format(Me.StartTime, "yyyy-MM-dd HH:mm:ss") & "'")
+            Dim drTask As DataRow = Cnn.GetSingleRow("Select * from WorkCenter_MPS Where FWorkCenterID=" & Me.WorkCenterID & " And FStartTime='" & Format(Me.StartTime, "yyyy-MM-dd HH:mm:ss") & "'")
             If Not drTask Is Nothing Then
                 Me.cmbWorkCenter.Value(False) = drTask.Item("FWorkCenterID")
                 Me.rdoType.Value(False) = CStr(drTask.Item("FType"))
@@ -58,9 +58,9 @@ Friend Class frmMPSEdit
                     Me.C1DateEdit1.Value = drTask.Item("FStartTime")
                     Me.C1DateEdit2.Value = drTask.Item("FEndTime")
                 End If
-                Me.CheckEditableStartTime(CShort(drTask.Item("FType")), CInt(drTask.Item("FWorkCenterID")), CDate(drTask.Item("FStartTime")))
-                Me.txtComment.Text = CStr(EasyFc.IsNull(drTask.Item("FComment"), "", "", False))
-                Me.Old_Number = CDbl(EasyFc.IsNull(drTask.Item("FNumber"), 0, "", False))
+                Me.CheckEditableStartTime(drTask.Item("FType"), drTask.Item("FWorkCenterID"), drTask.Item("FStartTime"))
+                Me.txtComment.Text = EasyFc.IsNull(drTask.Item("FComment"), "", "", False)
+                Me.Old_Number = EasyFc.IsNull(drTask.Item("FNumber"), 0, "", False)
                 ' Only holiday (4) and other (5) let the end time be typed; hours then follow from
                 ' it.
                 If drTask.Item("FType") = 4 Or drTask.Item("FType") = 5 Then
@@ -85,12 +85,12 @@ Friend Class frmMPSEdit
     Private Sub CheckEditableStartTime(ByVal Type As Short, ByVal WorkCenterID As Integer, ByVal StartTime As DateTime)
         ' Nothing sets both to year 1, which the Year > 1 tests read as no prior block.
         Me.PriorFreeBlockStartTime = Nothing : Me.PriorFreeBlockEndTime = Nothing
-        Dim drTask As DataRow = Cnn.GetSingleRow("Select Top 1 FType,FStartTime,FEndTime from WorkCenter_MPS Where FWorkCenterID=" & CStr(WorkCenterID) & " And FStartTime<'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "' Order by FStartTime Desc")
+        Dim drTask As DataRow = Cnn.GetSingleRow("Select Top 1 FType,FStartTime,FEndTime from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime<'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "' Order by FStartTime Desc")
         If Not drTask Is Nothing Then
             If drTask.Item("FType") = 3 Or drTask.Item("FType") = 4 Then
                 Me.C1DateEdit1.Enabled = True
-                Me.PriorFreeBlockStartTime = CDate(drTask.Item("FStartTime"))
-                Me.PriorFreeBlockEndTime = CDate(drTask.Item("FEndTime"))
+                Me.PriorFreeBlockStartTime = drTask.Item("FStartTime")
+                Me.PriorFreeBlockEndTime = drTask.Item("FEndTime")
             Else
                 Me.C1DateEdit1.Enabled = False
             End If
@@ -114,7 +114,7 @@ Friend Class frmMPSEdit
             ' work, repair or maintenance row on this centre starts after the start time.
             If Me.AddOrEdit = Easy.Win.EasyUser.DBKeyAddOrEdit.dbeEdit AndAlso Not IsDBNull(Me.dtOffWorkTime.Value) _
                 AndAlso Me.dtOffWorkTime.Value > Me.C1DateEdit2.Value Then
-                If Cnn.GetSingleValue("Select count(*) from WorkCenter_MPS Where FStartTime>'" & Format(Me.C1DateEdit1.Value, "yyyy-MM-dd HH:mm:ss") & "' And FWorkCenterID=" & CStr(Me.WorkCenterID) & " And FStartTime<>'" & Format(Me.StartTime, "yyyy-MM-dd HH:mm:ss") & "' And IsNull(FParentWorkCenterID,0)=0 And FType<=2") = 0 Then
+                If Cnn.GetSingleValue("Select count(*) from WorkCenter_MPS Where FStartTime>'" & Format(Me.C1DateEdit1.Value, "yyyy-MM-dd HH:mm:ss") & "' And FWorkCenterID=" & Me.WorkCenterID & " And FStartTime<>'" & Format(Me.StartTime, "yyyy-MM-dd HH:mm:ss") & "' And IsNull(FParentWorkCenterID,0)=0 And FType<=2") = 0 Then
                     MsgBox("后续无任务，本任务无需这么多时间！", MsgBoxStyle.Exclamation, "提示") : Exit Sub
                 End If
             End If
@@ -148,12 +148,12 @@ Friend Class frmMPSEdit
         Try
             If Me.AddOrEdit = Easy.Win.EasyUser.DBKeyAddOrEdit.dbeAdd Then
                 If Me.InsertBeforeWorkCenterID = 0 Then
-                    AppendTask(Me.cmbWorkCenter.Value(True), Me.rdoType.Value(True), Me.txtHours.Value(True), Me.C1DateEdit1.Value, Me.C1DateEdit2.Value, EasyFc.IsNull(Me.dtOffWorkTime.Value, CObj(Nothing), "", False), Me.NextOnWorkDateTime, Nothing, MPSDatas)
+                    AppendTask(Me.cmbWorkCenter.Value(True), Me.rdoType.Value(True), Me.txtHours.Value(True), Me.C1DateEdit1.Value, Me.C1DateEdit2.Value, EasyFc.IsNull(Me.dtOffWorkTime.Value, Nothing, "", False), Me.NextOnWorkDateTime, Nothing, MPSDatas)
                 Else
-                    InsertTask(Me.cmbWorkCenter.Value(True), Me.rdoType.Value(True), Me.txtHours.Value(True), Me.C1DateEdit1.Value, Me.C1DateEdit2.Value, EasyFc.IsNull(Me.dtOffWorkTime.Value, CObj(Nothing), "", False), Me.NextOnWorkDateTime, MPSDatas)
+                    InsertTask(Me.cmbWorkCenter.Value(True), Me.rdoType.Value(True), Me.txtHours.Value(True), Me.C1DateEdit1.Value, Me.C1DateEdit2.Value, EasyFc.IsNull(Me.dtOffWorkTime.Value, Nothing, "", False), Me.NextOnWorkDateTime, MPSDatas)
                 End If
             Else
-                UpdateTask(Me.cmbWorkCenter.Value(True), Me.StartTime, Me.rdoType.Value(True), Me.txtHours.Value(True), Me.C1DateEdit1.Value, Me.C1DateEdit2.Value, EasyFc.IsNull(Me.dtOffWorkTime.Value, CObj(Nothing), "", False), Me.NextOnWorkDateTime, MPSDatas)
+                UpdateTask(Me.cmbWorkCenter.Value(True), Me.StartTime, Me.rdoType.Value(True), Me.txtHours.Value(True), Me.C1DateEdit1.Value, Me.C1DateEdit2.Value, EasyFc.IsNull(Me.dtOffWorkTime.Value, Nothing, "", False), Me.NextOnWorkDateTime, MPSDatas)
             End If
             ' Sets the prior off-shift or holiday block's end to the new start, so the block and
             ' this entry meet without gap or overlap. Example: block 18:00-20:00 and start moved
@@ -207,7 +207,7 @@ Friend Class frmMPSEdit
         Dim WorkClassID As Integer = Cnn.GetSingleValue("Select IsNull(FWorkClassID,0) from Base_WorkCenter Where FID=" & Me.cmbWorkCenter.Value(True))
         If WorkClassID > 0 Then
             Dim dDate As String = Format(Me.C1DateEdit1.Value, "yyyy-MM-dd")
-            Dim dt As DataTable = Cnn.GetDataTable("Select * from Base_Work_Sect Where FParentID=" & CStr(WorkClassID) & " And FDisabled=0 Order by FCode")
+            Dim dt As DataTable = Cnn.GetDataTable("Select * from Base_Work_Sect Where FParentID=" & WorkClassID & " And FDisabled=0 Order by FCode")
             Dim i As Integer, dBegin As DateTime, dOff As DateTime
             For i = 0 To dt.Rows.Count - 1
                 dBegin = dDate & " " & dt.Rows(i).Item("FOnWorkTime")
@@ -248,12 +248,12 @@ Friend Class frmMPSEdit
     Private Sub cmbWorkCenter_ValueChanged(ByVal sender As Object, ByVal e As Easy.Win.Input.ValueChangedEventArgs) Handles cmbWorkCenter.ValueChanged
         ' Defaults the start to the latest end on this centre, so a new entry follows the last
         ' one. A centre with no rows starts now and stays editable.
-        Dim dEndTime As DateTime = CDate(Cnn.GetSingleValue("Select FEndTime from WorkCenter_MPS Where FWorkCenterID=" & e.NewValue & " Order by FEndTime desc"))
+        Dim dEndTime As DateTime = Cnn.GetSingleValue("Select FEndTime from WorkCenter_MPS Where FWorkCenterID=" & e.NewValue & " Order by FEndTime desc")
         If dEndTime.Year = 1 Then
             Me.StartTime = Now : Me.C1DateEdit1.Value = Now : Me.C1DateEdit1.Enabled = True
         Else
             Me.StartTime = dEndTime : Me.C1DateEdit1.Value = dEndTime : Me.C1DateEdit1.Enabled = False
-            Me.CheckEditableStartTime(CShort(Me.rdoType.Value(True)), CInt(e.NewValue), Me.StartTime)
+            Me.CheckEditableStartTime(Me.rdoType.Value(True), e.NewValue, Me.StartTime)
         End If
     End Sub
 
@@ -329,7 +329,7 @@ Friend Class frmMPSEdit
             Me.C1DateEdit2.Enabled = False
         End If
         If Me.cmbWorkCenter.Value(True) > 0 Then
-            Me.CheckEditableStartTime(CShort(e.NewValue), Me.cmbWorkCenter.Value(True), Me.StartTime)
+            Me.CheckEditableStartTime(e.NewValue, Me.cmbWorkCenter.Value(True), Me.StartTime)
         End If
     End Sub
 

@@ -92,7 +92,7 @@ Friend Class frmSetOverTime
 
             Dim aRow As DataRow = Cnn.GetSingleRow("Select * from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime='" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "'")
             Dim dt As DataTable = Cnn.GetDataTable("Select * from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime>'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "' And IsNull(FParentWorkCenterID,0)=0 Order By FStartTime")
-            Dim dtSkip As DataTable = Cnn.GetDataTable("Select FStartTime,FEndTime from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime>'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "' And FType=3 order by FStartTime")
+            Dim dtBreak As DataTable = Cnn.GetDataTable("Select FStartTime,FEndTime from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime>'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "' And FType=3 order by FStartTime")
             ' The later tasks and FType 3 rows must be read before this delete, because it removes
             ' every row from StartTime onward. The loop below then rebuilds them in start-time
             ' order.
@@ -100,15 +100,15 @@ Friend Class frmSetOverTime
             Cnn.Execute(Sql)
 
             Dim Expands(6) As MPSExpandData
-            Dim LastEndTime As Date = AppendSubTask(WorkCenterID, aRow("FParentStartTime"), aRow("FType"), aRow("FHours"), LessHours, dtNewOnWorkTime.Value, dtEndWorkTime.Value, IIf(dtOffWorkTime.Visible, dtOffWorkTime.Value, Nothing), NextOnWorkDateTime, dtSkip, SetExpandData(aRow, Expands))
-            Dim dblHours, newStartTime, newEndTime As Date
+            Dim LastEndTime As Date = AppendSubTask(WorkCenterID, aRow("FParentStartTime"), aRow("FType"), aRow("FHours"), LessHours, dtNewOnWorkTime.Value, dtEndWorkTime.Value, IIf(dtOffWorkTime.Visible, dtOffWorkTime.Value, Nothing), NextOnWorkDateTime, dtBreak, SetExpandData(aRow, Expands))
+            Dim TaskEndTime, TaskNextOnWorkTime, TaskOffWorkTime As Date
             For Each aRow In dt.Rows
-                ' dblHours is a Date here: LastEndTime plus the task's hours. For example, FHours
-                ' 2.5 adds 9000 seconds, so 08:00 becomes 10:30.
-                dblHours = DateAdd(DateInterval.Second, aRow("FHours") * 3600, LastEndTime)
-                newStartTime = Nothing
-                newEndTime = GetOffWorkTime(WorkCenterID, LastEndTime, dblHours, newStartTime, dtSkip)
-                LastEndTime = AppendTask(WorkCenterID, aRow("FType"), aRow("FHours"), LastEndTime, dblHours, newEndTime, newStartTime, dtSkip, SetExpandData(aRow, Expands))
+                ' TaskEndTime is LastEndTime plus the task's hours. For example, FHours 2.5
+                ' adds 9000 seconds, so 08:00 becomes 10:30.
+                TaskEndTime = DateAdd(DateInterval.Second, aRow("FHours") * 3600, LastEndTime)
+                TaskNextOnWorkTime = Nothing
+                TaskOffWorkTime = GetOffWorkTime(WorkCenterID, LastEndTime, TaskEndTime, TaskNextOnWorkTime, dtBreak)
+                LastEndTime = AppendTask(WorkCenterID, aRow("FType"), aRow("FHours"), LastEndTime, TaskEndTime, TaskOffWorkTime, TaskNextOnWorkTime, dtBreak, SetExpandData(aRow, Expands))
             Next
             Cnn.CommitTrans()
 
@@ -128,39 +128,39 @@ Friend Class frmSetOverTime
         dtOffWorkTime.Visible = False
         dtOffWorkTime.Value = Nothing
 
-        Dim dt As Date = DateAdd(DateInterval.Second, LessHours * 3600, dtNewOnWorkTime.Value)
-        dtEndWorkTime.Value = dt
+        Dim dEnd As Date = DateAdd(DateInterval.Second, LessHours * 3600, dtNewOnWorkTime.Value)
+        dtEndWorkTime.Value = dEnd
 
-        Dim cls As Integer = Cnn.GetSingleValue("Select IsNull(FWorkClassID,0) from Base_WorkCenter Where FID=" & WorkCenterID)
-        If cls > 0 Then
+        Dim WorkClassID As Integer = Cnn.GetSingleValue("Select IsNull(FWorkClassID,0) from Base_WorkCenter Where FID=" & WorkCenterID)
+        If WorkClassID > 0 Then
             Dim DateStr As String = Format(dtNewOnWorkTime.Value, "yyyy-MM-dd")
-            Dim dtOnOffWorkTime As DataTable = Cnn.GetDataTable("Select * from Base_Work_Sect Where FParentID=" & cls & " And FDisabled=0 Order by FCode")
+            Dim dtOnOffWorkTime As DataTable = Cnn.GetDataTable("Select * from Base_Work_Sect Where FParentID=" & WorkClassID & " And FDisabled=0 Order by FCode")
             Dim i As Integer
-            Dim nextOn, nextOff As Date
+            Dim OnWorkTime, OffWorkTime As Date
             For i = 0 To dtOnOffWorkTime.Rows.Count - 1
-                nextOn = CDate(DateStr & " " & dtOnOffWorkTime.Rows(i)("FOnWorkTime"))
-                nextOff = CDate(DateStr & " " & dtOnOffWorkTime.Rows(i)("FOffWorkTime"))
+                OnWorkTime = DateStr & " " & dtOnOffWorkTime.Rows(i)("FOnWorkTime")
+                OffWorkTime = DateStr & " " & dtOnOffWorkTime.Rows(i)("FOffWorkTime")
                 ' A section that crosses midnight ends the next day. Later sections then use that
                 ' next date.
-                If nextOn > nextOff Then
-                    nextOff = nextOff.AddDays(1)
-                    DateStr = Format(nextOff, "yyyy-MM-dd")
+                If OnWorkTime > OffWorkTime Then
+                    OffWorkTime = OffWorkTime.AddDays(1)
+                    DateStr = Format(OffWorkTime, "yyyy-MM-dd")
                 End If
                 ' The first section still open at the new start decides things. If the projected
                 ' end reaches its off time, the off-time editor is shown. Otherwise the work fits
                 ' and the search stops.
-                If nextOff > dtNewOnWorkTime.Value Then
-                    If dt >= nextOff Then
-                        dtOffWorkTime.Value = nextOff
+                If OffWorkTime > dtNewOnWorkTime.Value Then
+                    If dEnd >= OffWorkTime Then
+                        dtOffWorkTime.Value = OffWorkTime
                         lblOffWorkTime.Visible = True
                         dtOffWorkTime.Visible = True
                         If i < dtOnOffWorkTime.Rows.Count - 1 Then
-                            NextOnWorkDateTime = CDate(DateStr & " " & dtOnOffWorkTime.Rows(i + 1)("FOnWorkTime"))
+                            NextOnWorkDateTime = DateStr & " " & dtOnOffWorkTime.Rows(i + 1)("FOnWorkTime")
                         Else
                             ' After the last section, the next shift is the first section again, a
                             ' day later if that is before the projected end.
-                            NextOnWorkDateTime = CDate(DateStr & " " & dtOnOffWorkTime.Rows(0)("FOnWorkTime"))
-                            If NextOnWorkDateTime < dt Then NextOnWorkDateTime = NextOnWorkDateTime.AddDays(1)
+                            NextOnWorkDateTime = DateStr & " " & dtOnOffWorkTime.Rows(0)("FOnWorkTime")
+                            If NextOnWorkDateTime < dEnd Then NextOnWorkDateTime = NextOnWorkDateTime.AddDays(1)
                         End If
                         Exit For
                     Else
@@ -170,11 +170,11 @@ Friend Class frmSetOverTime
             Next
             dtOnOffWorkTime.Dispose() : dtOnOffWorkTime = Nothing
 
-            dt = Cnn.GetSingleValue("Select Top 1 FEndTime from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime>'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "' And FType=3 Order By FStartTime")
+            dEnd = Cnn.GetSingleValue("Select Top 1 FEndTime from WorkCenter_MPS Where FWorkCenterID=" & WorkCenterID & " And FStartTime>'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") & "' And FType=3 Order By FStartTime")
             ' A year of 1 is the default Date and means no later FType 3 row. Otherwise that row's
             ' end becomes the next on-work time.
-            If dt.Year > 1 Then
-                NextOnWorkDateTime = dt
+            If dEnd.Year > 1 Then
+                NextOnWorkDateTime = dEnd
             End If
         End If
     End Sub
