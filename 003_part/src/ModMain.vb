@@ -146,7 +146,7 @@ Module ModMain
     ''' Number is the parent quantity and may be negative to take a quantity back out. Example: 10
     ''' products, 2 of A per product and 3 of B per A, gives A 20 and B 60.
     ''' </summary>
-    Private Function GetChildMat(ByVal Grid As Easy.Win.EasyGrid, ByVal SaleOrderBillID As Integer, ByVal MaterielID As Integer, ByVal Number As Double) As Integer
+    Private Sub GetChildMat(ByVal Grid As Easy.Win.EasyGrid, ByVal SaleOrderBillID As Integer, ByVal MaterielID As Integer, ByVal Number As Double)
         Dim Rows As DataTable, Row As DataRow, I As Integer
         Rows = Cnn.GetDataTable("Select FMaterielID,FNumber from Materiel_ChildMat Where FID=" & MaterielID)
         If Rows.Rows.Count > 0 Then
@@ -181,7 +181,7 @@ Module ModMain
         End If
 
         Rows.Dispose() : Rows = Nothing
-    End Function
+    End Sub
     Private Sub BillEvent_GridItemChanged(ByVal sender As Object, ByVal e As Easy.Win.EasyBill.EventHandler.GridItemChangedEventArgs) Handles BillEvent.GridItemChanged
         Dim I As Integer, HoursPerDay As Double
         Select Case e.TemplateID
@@ -331,19 +331,19 @@ Module ModMain
                             frmProgress.Refresh()
                             EasyBill.FillGrid(CType(e.DataWindow, Easy.Win.EasyBill.DataWindow).Grid("Bill_MPSPlan_MPS"), DataTable)
 
-                            Dim Rows As DataRow, Row As DataRow, I As Integer, DataTable2 As DataTable
+                            Dim PlanRow As DataRow, Row As DataRow, I As Integer, WPTable As DataTable
                             With CType(e.DataWindow, Easy.Win.EasyBill.DataWindow).Grid("Bill_MPSPlan_Detail")
                                 ' Editing is turned off while detail rows are generated and turned
                                 ' back on at the end.
                                 .AllowEditing = False
-                                For Each Rows In DataTable.Rows
+                                For Each PlanRow In DataTable.Rows
 
                                     ' Each selected plan line gets one detail row per working
                                     ' procedure of its material, in FOrder order. A material with
                                     ' no procedures gets no detail rows.
-                                    DataTable2 = Cnn.GetDataTable("Select FWorkingProcedureID from Materiel_WP Where FID=" & Rows("FMaterielID") & " Order by FOrder")
+                                    WPTable = Cnn.GetDataTable("Select FWorkingProcedureID from Materiel_WP Where FID=" & PlanRow("FMaterielID") & " Order by FOrder")
 
-                                    For Each Row In DataTable2.Rows
+                                    For Each Row In WPTable.Rows
                                         ' If the current row is still blank (FMaterielID 0), it is
                                         ' filled instead of adding another row.
                                         If .Row >= 0 AndAlso .Cells(, "FMaterielID", , True) = 0 Then
@@ -351,14 +351,14 @@ Module ModMain
                                         Else
                                             I = .Rows.Insert()
                                         End If
-                                        .Cells(I, "FPlanBillID", , True) = Rows("FBillID")
-                                        .Cells(I, "FPlanDetailOrder", , True) = Rows("FPlanDetailOrder")
-                                        .Cells(I, "FSaleOrderBillID", , True) = Rows("FSaleOrderBillID")
-                                        .Cells(I, "FMaterielID", , True) = Rows("FMaterielID")
+                                        .Cells(I, "FPlanBillID", , True) = PlanRow("FBillID")
+                                        .Cells(I, "FPlanDetailOrder", , True) = PlanRow("FPlanDetailOrder")
+                                        .Cells(I, "FSaleOrderBillID", , True) = PlanRow("FSaleOrderBillID")
+                                        .Cells(I, "FMaterielID", , True) = PlanRow("FMaterielID")
                                         .Cells(I, "FWorkingProcedureID", , True) = Row("FWorkingProcedureID")
-                                        .Cells(I, "FNumber", , True) = Rows("FNumber")
+                                        .Cells(I, "FNumber", , True) = PlanRow("FNumber")
                                     Next
-                                    DataTable2.Dispose() : DataTable2 = Nothing
+                                    WPTable.Dispose() : WPTable = Nothing
                                 Next
                                 DataTable.Dispose() : DataTable = Nothing
                                 .AllowEditing = True
