@@ -438,29 +438,25 @@ Module ModMain
         Dim finfo As FtpSupport.Win32FindData
         Dim i As Integer
 
-        Try
-            ftp.SetCurrentDirectory("/" & FtpDir & Path)
-            For Each finfo In ftp.FindFiles()
-                If Left(finfo.FileName, 1) <> "." Then
-                    If finfo.FileAttributes = FileAttributes.Directory Then
-                        GetServerUpdateFiles(ftp, FtpDir, IIf(Path = "/", "", Path) & "/" & finfo.FileName)
-                        ftp.SetCurrentDirectory("/" & FtpDir & Path)
-                    ElseIf LCase(finfo.FileName) <> "start.exe" And LCase(finfo.FileName) <> "ftpsupport.dll" And LCase(finfo.FileName) <> "version.ini" And LCase(finfo.FileName) <> "update.ini" And LCase(finfo.FileName) <> "start.ini" And LCase(finfo.FileName) <> "loginfo.ini" And LCase(finfo.FileName) <> "user.ini" And LCase(finfo.FileName) <> "easyconfig.inf" Then
-                        If ServerUpdateFiles Is Nothing Then
-                            ReDim Preserve ServerUpdateFiles(0)
-                        Else
-                            ReDim Preserve ServerUpdateFiles(ServerUpdateFiles.Length)
-                        End If
-                        i = ServerUpdateFiles.Length - 1
-                        ServerUpdateFiles(i).FileName = finfo.FileName
-                        ServerUpdateFiles(i).Path = Path
-                        ServerUpdateFiles(i).LastWriteTime = finfo.LastWriteTime.AddHours(-8)
+        ftp.SetCurrentDirectory("/" & FtpDir & Path)
+        For Each finfo In ftp.FindFiles()
+            If Left(finfo.FileName, 1) <> "." Then
+                If finfo.FileAttributes = FileAttributes.Directory Then
+                    GetServerUpdateFiles(ftp, FtpDir, IIf(Path = "/", "", Path) & "/" & finfo.FileName)
+                    ftp.SetCurrentDirectory("/" & FtpDir & Path)
+                ElseIf LCase(finfo.FileName) <> "start.exe" And LCase(finfo.FileName) <> "ftpsupport.dll" And LCase(finfo.FileName) <> "version.ini" And LCase(finfo.FileName) <> "update.ini" And LCase(finfo.FileName) <> "start.ini" And LCase(finfo.FileName) <> "loginfo.ini" And LCase(finfo.FileName) <> "user.ini" And LCase(finfo.FileName) <> "easyconfig.inf" Then
+                    If ServerUpdateFiles Is Nothing Then
+                        ReDim Preserve ServerUpdateFiles(0)
+                    Else
+                        ReDim Preserve ServerUpdateFiles(ServerUpdateFiles.Length)
                     End If
+                    i = ServerUpdateFiles.Length - 1
+                    ServerUpdateFiles(i).FileName = finfo.FileName
+                    ServerUpdateFiles(i).Path = Path
+                    ServerUpdateFiles(i).LastWriteTime = finfo.LastWriteTime.AddHours(-8)
                 End If
-            Next
-        Catch
-            Throw
-        End Try
+            End If
+        Next
     End Sub
 
     ''' <summary>
