@@ -190,11 +190,12 @@ Friend Class frmMPSEdit
     End Sub
     ''' <summary>
     ''' Works out the end time as start plus hours, then finds the shift the task runs into.
-    ''' Sections of the centre's work class are taken in FCode order. The first section ending after
-    ''' the start decides: an end before that section's end fits and shows no shift end.
+    ''' Sections of the centre's work class are taken in FCode order. The first section ending at or
+    ''' after the start decides: an end before that section's end fits and shows no shift end.
     ''' Otherwise that section's end is shown as the shift end, and the next section's start becomes
     ''' NextOnWorkDateTime. Example: sections 08:00-12:00 and 13:00-17:00, start 10:00, 4 h give end
-    ''' 14:00, shift end 12:00 and next on-work 13:00.
+    ''' 14:00, shift end 12:00 and next on-work 13:00. A start at a section's end shows that end,
+    ''' which OK refuses, so nothing is put between a split block's segment and its break.
     ''' </summary>
     Private Sub ShowOffWorkTime()
         If IsDBNull(Me.C1DateEdit1.Value) Then Exit Sub
@@ -218,7 +219,7 @@ Friend Class frmMPSEdit
                     dOff = dOff.AddDays(1)
                     dDate = Format(dOff, "yyyy-MM-dd")
                 End If
-                If dOff > Me.C1DateEdit1.Value Then
+                If dOff >= Me.C1DateEdit1.Value Then
                     If dEnd < dOff Then
                         Exit For
                     Else

@@ -76,11 +76,15 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub B5_AnEntryInsertedAfterABreakMayNotStartBeforeTheBreak()
-        Lay(1, 0, 4, At(8)) : Lay(1, 0, 1, At(13))
-        Dim log As String = RunPart("frmMain|call BriroVo.Tests.Jobs.InsertAfterBreak|result Cancel", "frmMPSEdit|call BriroVo.Tests.Jobs.EarlyHoliday")
+    Public Sub B5_AnEntryIsInsertedNeitherBeforeTheBreakItFollowsNorInsideASplitBlock()
+        Lay(1, 0, 4, At(8)) : Lay(1, 0, 1, At(13)) : Lay(3, 0, 2, At(11))
+        Dim log As String = RunPart("frmMain|call BriroVo.Tests.Jobs.InsertAfterBreak|result Cancel", "frmMPSEdit|call BriroVo.Tests.Jobs.EarlyHoliday",
+            "frmMPSEdit|call BriroVo.Tests.Jobs.HourOff")
         Assert.Contains("起始时间不能小于前一个休息块的起始时间!", log)
         Assert.Equal("0:8-12 3c:12-13 0:13-14", Rows(1))
+        ' After the first segment of a block split at 12:00, the entry would start at the section's end.
+        Assert.Contains("下班时间必须大于起始时间！", log)
+        Assert.Equal("0:11-12 3c:12-13 0c:13-14", Rows(3))
     End Sub
 
     <Fact>

@@ -125,11 +125,14 @@ Public Class Jobs
         CType(Named(form, "btnOK"), Button).PerformClick()
         Return ""
     End Function
-    ' B5: 插入块到前面 on the block that follows a break; frmMPSEdit is answered by EarlyHoliday.
+    ' B5: 插入块到前面 on the block that follows a break, answered by EarlyHoliday; then 插入块到后面 on the
+    ' first segment of centre 3's split block, answered by HourOff.
     Public Shared Function InsertAfterBreak(ByVal form As Form) As String
         Dim gantt As GanttMPS = All(form).OfType(Of GanttMPS)().First()
         Mouse(Block(Of GanttBlock)(gantt, 1, At(13)), "MouseUp", 5, 5, MouseButtons.Right)
         ClickMenu(gantt, "插入块到前面")
+        Mouse(Block(Of GanttBlock)(gantt, 3, At(11)), "MouseUp", 5, 5, MouseButtons.Right)
+        ClickMenu(gantt, "插入块到后面")
         Return ""
     End Function
     ' A holiday from 11 to 12, before the start of the break (12-13) that it follows; given up when refused.
@@ -137,6 +140,14 @@ Public Class Jobs
         CType(Named(form, "rdoType"), Easy.Win.Input.InputBase).Value(True) = 4
         CType(Named(form, "C1DateEdit1"), C1.Win.C1Input.C1DateEdit).Value = At(11)
         CType(Named(form, "C1DateEdit2"), C1.Win.C1Input.C1DateEdit).Value = At(12)
+        CType(Named(form, "btnOK"), Button).PerformClick()
+        If form.DialogResult = DialogResult.None Then CType(Named(form, "btnCancel"), Button).PerformClick()
+        Return ""
+    End Function
+    ' 放假 for 1 h from where the form starts it; given up when refused.
+    Public Shared Function HourOff(ByVal form As Form) As String
+        CType(Named(form, "rdoType"), Easy.Win.Input.InputBase).Value(True) = 4
+        CType(Named(form, "txtHours"), Easy.Win.Input.InputBase).Value(True) = 1
         CType(Named(form, "btnOK"), Button).PerformClick()
         If form.DialogResult = DialogResult.None Then CType(Named(form, "btnCancel"), Button).PerformClick()
         Return ""
