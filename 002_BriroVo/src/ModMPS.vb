@@ -175,8 +175,8 @@ Module ModMPS
             EndTime = IIf(OffWorkTime.Year > 1, OffWorkTime, EndTime)
             Dim SubHours As Double = Format(DateDiff(DateInterval.Second, StartTime, EndTime) / 3600, "0.##")
             ' A zero-length first segment, as when StartTime equals the off-work time, writes no
-            ' main row.
-            If SubHours > 0 Then
+            ' main row. A shorter one than SubHours can show, under 18 s, still writes it.
+            If EndTime > StartTime Then
                 Dim FName As String = "FWorkCenterID,FType,FStartTime,FEndTime,FSubHours,FHours"
                 Dim FValue As String = WorkCenterID & "," & Type & ",'" & Format(StartTime, "yyyy-MM-dd HH:mm:ss") _
                     & "','" & Format(EndTime, "yyyy-MM-dd HH:mm:ss") & "'," & SubHours & "," & Hours

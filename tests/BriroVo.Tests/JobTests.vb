@@ -19,12 +19,13 @@ Public Class JobTests
 
     <Fact>
     Public Sub B1_AutoMPSLaysOutAPlanLineOnTheFreeCentreAndSkipsOneWithoutHours()
-        Lay(1, 5, 2, At(8))
+        ' Centre 1 is free from 11:59:55: the line's first segment, 5 s long, is still its main row.
+        Lay(1, 5, 4 - 5 / 3600, At(8))
         Dim log As String = RunPart("frmMain|call BriroVo.Tests.Jobs.AutoMPS|result Cancel", "frmAutoMPS|click btnRefresh|click btnSelAll|click btnAutoToMPS", Yes(1))
         Assert.Contains("钻孔没有设定单位工时！", log)
-        Assert.Contains("=> 4 blocks", log)
-        Assert.Equal("5:8-10 0:10-12 3c:12-13 0c:13-16", Rows(1))
-        Assert.Equal({"10 16", "0"}, {PlanLine(1), PlanLine(2)})
+        Assert.Contains("=> 6 blocks", log)
+        Assert.Equal("5:8-12 0:12-12 3c:12-13 0c:13-17 3c:17-32 0c:32-33", Rows(1))
+        Assert.Equal({"10 33", "0"}, {PlanLine(1), PlanLine(2)})
     End Sub
 
     <Fact>
